@@ -167,7 +167,7 @@ Partial Public Class Form1
                             wsjtx_flag = 1
                             ' Right-aligns the count in six characters, e.g. 123 becomes "   123".
                             ' Counts above 999999 keep only their last six digits.
-                            Label12.Text = Right("     " & adif_counts.ToString, 6) & " 件"
+                            Label12.Text = Microsoft.VisualBasic.Right("     " & adif_counts.ToString, 6) & " 件"
                             Label12.Enabled = True
                             wsjtx_last_adif_rec_mae = wsjtx_rec
                             Timer8.Enabled = False
@@ -198,7 +198,7 @@ Partial Public Class Form1
                                 count_adif_sub()
                                 jtdx_rec = adif_counts
                                 Timer8.Enabled = False
-                                Label14.Text = Right("     " & adif_counts.ToString, 6) & " 件"
+                                Label14.Text = Microsoft.VisualBasic.Right("     " & adif_counts.ToString, 6) & " 件"
                                 Label14.Enabled = True
                                 jtdx_last_adif_rec_mae = jtdx_rec
                                 use_log_path = jtdx_log_path
@@ -233,7 +233,7 @@ Partial Public Class Form1
                             js8call_rec = adif_counts
                             Timer8.Enabled = False
                             If js8call_mshv_disp_flag = "Yes" Then
-                                Label15.Text = Right("     " & adif_counts.ToString, 6) & " 件"
+                                Label15.Text = Microsoft.VisualBasic.Right("     " & adif_counts.ToString, 6) & " 件"
                                 Label15.Enabled = True
                             End If
                             js8call_last_adif_rec_mae = js8call_rec
@@ -265,7 +265,7 @@ Partial Public Class Form1
                         mshv_rec = lineCount - 4
                         Timer8.Enabled = False
                         If js8call_mshv_disp_flag = "Yes" Then
-                            Label17.Text = Right("     " & mshv_rec.ToString, 6) & " 件"
+                            Label17.Text = Microsoft.VisualBasic.Right("     " & mshv_rec.ToString, 6) & " 件"
                             Label17.Enabled = True
                         End If
                         mshv_last_adif_rec_mae = mshv_rec
@@ -285,7 +285,7 @@ Partial Public Class Form1
                 adif_log_file_path = wsjtx_log_path
                 count_adif_sub()
                 wsjtx_rec = adif_counts
-                Label12.Text = Right("     " & adif_counts.ToString, 6) & " 件"
+                Label12.Text = Microsoft.VisualBasic.Right("     " & adif_counts.ToString, 6) & " 件"
                 Label12.Enabled = False
                 wsjtx_last_adif_rec_mae = wsjtx_rec
                 last_qso_data_adif = adif_last_str
@@ -305,7 +305,7 @@ Partial Public Class Form1
                 last_qso_data_adif = adif_last_str
                 ft8_str_last = adif_last_str
                 ft8_str_last_jtdx = adif_last_str
-                Label14.Text = Right("     " & adif_counts.ToString, 6) & " 件"
+                Label14.Text = Microsoft.VisualBasic.Right("     " & adif_counts.ToString, 6) & " 件"
                 Label14.Enabled = False
                 kidou_exe_name = ""
                 Label9.Text = ""
@@ -324,7 +324,7 @@ Partial Public Class Form1
                 ft8_str_last_js8call = adif_last_str
                 ft8_str_last = adif_last_str
                 If js8call_mshv_disp_flag = "Yes" Then
-                    Label15.Text = Right("     " & adif_counts.ToString, 6) & " 件"
+                    Label15.Text = Microsoft.VisualBasic.Right("     " & adif_counts.ToString, 6) & " 件"
                     Label15.Enabled = False
                 End If
                 kidou_exe_name = ""
@@ -348,7 +348,7 @@ Partial Public Class Form1
                 last_qso_data_adif = lines(lineCount - 4)
                 ft8_str_last_mshv = lines(lineCount - 4)
                 If js8call_mshv_disp_flag = "Yes" Then
-                    Label17.Text = Right("     " & mshv_rec.ToString, 6) & " 件"
+                    Label17.Text = Microsoft.VisualBasic.Right("     " & mshv_rec.ToString, 6) & " 件"
                     Label17.Enabled = False
                 End If
                 kidou_exe_name = ""

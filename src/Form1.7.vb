@@ -406,13 +406,13 @@ Partial Public Class Form1
             End If
         Next i
 
-        If VB.InStr(Hamlog.str, "<call:") > 0 Or VB.InStr(Hamlog.str, "<CALL:") > 0 Then
+        If VB.InStr(str_adi, "<call:") > 0 Or VB.InStr(str_adi, "<CALL:") > 0 Then
 
 
-            If Hamlog.str <> wsjtx_use_udp_n1mm_to_log_str_mae Then
+            If str_adi <> wsjtx_use_udp_n1mm_to_log_str_mae Then
                 read_udp_n1mm_adif_sub()
             End If
-            wsjtx_use_udp_n1mm_to_log_str_mae = Hamlog.str
+            wsjtx_use_udp_n1mm_to_log_str_mae = str_adi
 
         End If
 

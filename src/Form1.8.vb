@@ -541,9 +541,9 @@ Partial Public Class Form1
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
 
-        ' One Form8 is kept and shown modeless. A new one is created only before the first show or
+        ' One Form13 is kept and shown modeless. A new one is created only before the first show or
         ' after the old one has been closed and disposed.
-        If f13 Is Nothing OrElse f13.IsDisposed Then f13 = New Form8()
+        If f13 Is Nothing OrElse f13.IsDisposed Then f13 = New Form13()
         f13.Show()
 
     End Sub
@@ -551,6 +551,14 @@ Partial Public Class Form1
     Private Sub Send2LOTWToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles Send2LOTWToolStripMenuItem.Click
         test_sub_1()
 
+    End Sub
+
+    ''' <summary>
+    ''' 最後のＱＳＯを LoTW へ送る (Send2LOTW メニュー)
+    ''' </summary>
+    Private Sub test_sub_1()
+        send_to_LoTW.timeoff_to_timon_sub()
+        send_to_LoTW.send_to_LoTW_sub()
     End Sub
 
 End Class

@@ -19,7 +19,7 @@ Partial Public Class Form1
     Dim disp_end_flag As Integer
     Dim end_flag As Integer
     Dim f9 As Form9 = New Form9
-    Dim f13 As Form8 = New Form8
+    Dim f13 As Form13 = New Form13
     Dim ini_write_flag As Integer
     Dim Form1_Activated_flag As Integer
     Dim send_str_Len As Integer

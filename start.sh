@@ -1,0 +1,18 @@
+#!/bin/bash
+# Builds digi2thw and starts it under Mono with the stand-ins of stubs/ (see README.md).
+set -e
+root="$(cd "$(dirname "$0")" && pwd)"
+out="$root/src/bin/Debug/net48"
+dotnet build "$root/src/digi2thw.vbproj" -nologo -v q
+"$root/stubs/prepare.sh" "$out"
+export LANG=ja_JP.UTF-8 MONO_IOMAP=all ComSpec="$root/stubs/cmd.sh"
+export DIGI2THW_DESKTOP="${DIGI2THW_DESKTOP:-$out/desktop.txt}"
+export DIGI2THW_THW_RECORD="${DIGI2THW_THW_RECORD:-$out/thw_record.txt}"
+export DIGI2THW_SETTIME_FILE="${DIGI2THW_SETTIME_FILE:-$out/settime.txt}"
+touch "$DIGI2THW_DESKTOP"
+if [ -z "$DISPLAY" ]; then
+  Xvfb :99 -screen 0 1024x768x24 >/dev/null 2>&1 &
+  export DISPLAY=:99
+  sleep 1
+fi
+exec mono "$out/digi2thw.exe" "$@"

@@ -1,0 +1,21 @@
+#!/bin/bash
+# Builds digi2thw and its tests, puts the stand-ins beside them and runs the tests under Mono
+# (in Xvfb when there is no display).  Ends with "N passed, N failed".
+set -e
+root="$(cd "$(dirname "$0")" && pwd)"
+out="$root/tests/digi2thw.Tests/bin/Debug/net48"
+dotnet build "$root/tests/digi2thw.Tests/digi2thw.Tests.vbproj" -nologo -v q
+"$root/stubs/prepare.sh" "$out"
+export LANG=ja_JP.UTF-8 MONO_IOMAP=all ComSpec="$root/stubs/cmd.sh"
+runner=$(ls "$HOME"/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
+run=(mono "$runner" "$out/digi2thw.Tests.dll" -noappdomain -parallel none)
+[ -z "$DISPLAY" ] && run=(xvfb-run -a -s "-screen 0 1024x768x24" "${run[@]}")
+set +e
+"${run[@]}" | tee /tmp/digi2thw-tests.log
+status=${PIPESTATUS[0]}
+summary=$(grep -E "Total: [0-9]+" /tmp/digi2thw-tests.log | tail -1)
+total=$(sed -E 's/.*Total: ([0-9]+).*/\1/' <<<"$summary")
+failed=$(sed -E 's/.*Failed: ([0-9]+).*/\1/' <<<"$summary")
+errors=$(sed -E 's/.*Errors: ([0-9]+).*/\1/' <<<"$summary")
+echo "$((${total:-0} - ${failed:-0})) passed, $((${failed:-0} + ${errors:-0})) failed"
+exit $status
