@@ -633,6 +633,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        ' Exit_sub の Application.Exit からの FormClosing は済んでいる (Mono の Application.Exit は再入を防がない)
+        If e.CloseReason = CloseReason.ApplicationExitCall Then Exit Sub
         If DataGridView1_diap_flag = 1 Then
             DataGridView1_cell_width = DataGridView1.Columns(0).Width.ToString
             For ik = 1 To 6

@@ -143,13 +143,13 @@ Partial Public Class Form1
         koumoku_data(1) = qslmsg_adi
         koumoku_data(2) = comment_adi
 
-        If Trim(last_qso_data_csv) <> "" Then
+        If Trim(last_qso_data_adif) <> "" Then
             If error_log_flag = 1 Then
                 If InStr(last_qso_data_adif, "<") = 0 Then
                     PrintLine(fileNo40, "    この行には < が含まれていません。")
                 End If
             End If
-            adif_sub_str = last_qso_data_csv
+            adif_sub_str = last_qso_data_adif
             If mshv_flag = 1 Then
                 mshv_sub_str = ft8_str_last_mshv
                 read_mshv_sub()
@@ -175,7 +175,7 @@ Partial Public Class Form1
             Else
                 buf0 = Microsoft.VisualBasic.Left(ymd_adi, 4)
                 buf1 = Mid(ymd_adi, 5, 2)
-                buf2 = Microsoft.VisualBasic.Right(ymd_adi, 2)
+                buf2 = Mid(ymd_adi, 7, 2)
                 adi_date = buf0 & "/" & buf1 & "/" & buf2
             End If
             ymd_utc = adi_date  'yyyy/mm/dd

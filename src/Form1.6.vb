@@ -327,6 +327,9 @@ Partial Public Class Form1
             string_clear_sub()
         End If
     End Sub
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        Manual_transfer_to_hdb_sub()
+    End Sub
     Private Sub Manual_transfer_to_hdb_sub()
         If error_log_flag = 1 Then
             PrintLine(fileNo40, "Private Sub Manual_transfer_to_hdb_sub()")

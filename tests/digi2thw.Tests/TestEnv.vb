@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Linq
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -47,10 +48,42 @@ Public Class TestEnv
         Return f
     End Function
 
+    Public Const WsjtxWindow As String = "QWidget" & vbTab & "WSJT-X   v2.6.1   by K1JT et al." & vbLf
+
+    ''' <summary>THW's main window and its QSO window TForm_A with 16 child windows.</summary>
+    Public Shared Function ThwWindows(eighth_child As String) As String
+        Dim s As String = "TThwin" & vbTab & "Turbo HAMLOG" & vbLf & "TForm_A" & vbTab & "QSO" & vbLf
+        For i As Integer = 1 To 16
+            s &= vbTab & "TEdit" & vbTab & If(i = 8, eighth_child, "E" & i) & vbLf
+        Next
+        Return s
+    End Function
+
+    ''' <summary>
+    ''' Starts the main window with WSJT-X running (its log holds one QSO) and these settings,
+    ''' and lets Timer1 find WSJT-X, as the program does.
+    ''' </summary>
+    Public Function StartWithWsjtx(desktop_lines As String, ParamArray settings() As String) As Form1
+        File.WriteAllLines(FilePath("wsjtx_log.adi"), {"WSJT-X ADIF Export<eoh>", Adif("K1ABC", "20261201", "1015", "14.075500", "FT8")})
+        Ini({"hamlog_hdb_dir=" & FilePath("Hamlog.hdb"), "wsjtx_log_path=" & FilePath("wsjtx_log.adi"),
+             "wsjtx_log_adif=" & FilePath("wsjtx_log.adi"), "HamlogHdb_auto_append_flag=Yes",
+             "send_freq_to_thw=Yes", "send_freq_type=Dial_QRG_kHz"}.Concat(settings).ToArray())
+        Desktop(WsjtxWindow & desktop_lines)
+        Dim f = StartForm1()
+        Invoke(f, "Timer1_Tick", Nothing, EventArgs.Empty)
+        Return f
+    End Function
+
+    ''' <summary>WSJT-X logs a QSO; the next Timer8 tick finds it.</summary>
+    Public Sub LogQso(f As Form1, record As String)
+        File.AppendAllText(FilePath("wsjtx_log.adi"), record & vbLf)
+        Invoke(f, "Timer8_sub")
+    End Sub
+
+    ''' <summary>Ends the main window through the program's own exit, which closes its trace log.</summary>
     Public Shared Sub CloseForm1()
-        FileClose(fileNo40)
+        Invoke(Global.digi2thw.My.MyProject.Forms.Form1, "Exit_sub")
         error_log_flag = 0
-        Global.digi2thw.My.MyProject.Forms.Form1.Dispose()
         Global.digi2thw.My.MyProject.Forms.Form1 = Nothing
     End Sub
 
