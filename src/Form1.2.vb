@@ -104,6 +104,8 @@ Partial Public Class Form1
             kidou_1st_qso_log_sub()
             Timer8_sub_1st()
             Timer8.Enabled = True
+            ' WSJT-X の UDP (N1MM) 受信は WSJT-X が見つかってから始める (Form1_Activated の時点ではまだ不明)
+            If log_type = "WSJT-X" And wsjtx_use_udp_n1mm_to_log = "Yes" Then wsjtx_udp_n1mm_start_sub()
 
         Else
 

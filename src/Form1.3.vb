@@ -347,7 +347,6 @@ Partial Public Class Form1
                     Timer8.Enabled = True
                 End If
             Else
-                Timer2.Enabled = False
                 Timer8.Interval = 2000
                 Timer8.Enabled = True
             End If

@@ -388,6 +388,12 @@ Partial Public Class Form1
 
         '2025/05/23 wsjt-x n1mm log to digi2thw
 
+        ' 受信スレッドから画面のスレッドへ移す (ファイル番号 fileNo40 も画面のスレッドのもの)
+        If InvokeRequired Then
+            Invoke(New AsyncCallback(AddressOf ReceiveCallback), ar)
+            Return
+        End If
+
         If error_log_flag = 1 Then
             PrintLine(fileNo40, "          Private Sub ReceiveCallback()")
         End If

@@ -36,19 +36,31 @@ Module Module2
         End Sub
 
         Private Sub set_tcp_qso_sub(ByVal qso_adif As String)
+            Dim ymd, hhmm, mode As String
             qso_adif = Trim(Replace(Replace(qso_adif, vbCr, ""), vbLf, " "))
             If InStr(qso_adif, "<") > 0 Then
                 qso_adif = Mid(qso_adif, InStr(qso_adif, "<"))
             End If
-            ' ADIF を call_adi などに読み込む
-            adif_sub_str = qso_adif
-            MSHV.read_mshv_sub_()
+            ' ログファイルから読む時 (read_adif_sub) と同じく、_off と submode があればそちらを使う。
+            ' このスレッドでは fileNo40 に書けないので read_adif_sub は呼ばない。
+            ymd = adif_item(qso_adif, "qso_date_off")
+            If ymd = "" Then ymd = adif_item(qso_adif, "qso_date")
+            hhmm = adif_item(qso_adif, "time_off")
+            If hhmm = "" Then hhmm = adif_item(qso_adif, "time_on")
+            mode = adif_item(qso_adif, "submode")
+            If mode = "" Then mode = adif_item(qso_adif, "mode")
             last_qso_data_adif = qso_adif
-            last_qso_data_csv = Left(ymd_adi, 4) & "-" & Mid(ymd_adi, 5, 2) & "-" & Mid(ymd_adi, 7, 2) & "," &
-                Left(hhmm_adi, 2) & ":" & Mid(hhmm_adi, 3, 2) & "," & Trim(call_adi) & "," & Trim(gl_adi) & "," &
-                Trim(freq_adi) & "," & Trim(mode_adi) & "," & Trim(sent_adi) & "," & Trim(rcvd_adi) & ",J"
+            last_qso_data_csv = Left(ymd, 4) & "-" & Mid(ymd, 5, 2) & "-" & Mid(ymd, 7, 2) & "," &
+                Left(hhmm, 2) & ":" & Mid(hhmm, 3, 2) & "," & adif_item(qso_adif, "call") & "," & adif_item(qso_adif, "gridsquare") & "," &
+                adif_item(qso_adif, "freq") & "," & mode & "," & adif_item(qso_adif, "rst_sent") & "," & adif_item(qso_adif, "rst_rcvd") & ",J"
+            ' Timer2_Tick は msg が変わった時に処理する
             msg = qso_adif
         End Sub
+
+        Private Function adif_item(ByVal qso_adif As String, ByVal name As String) As String
+            Dim m As RegularExpressions.Match = RegularExpressions.Regex.Match(qso_adif, "<" & name & ":\d+[^>]*>([^<]*)", RegularExpressions.RegexOptions.IgnoreCase)
+            Return UCase(Trim(m.Groups(1).Value))
+        End Function
     End Class
 
 End Module

@@ -20,6 +20,8 @@ Public Class TestEnv
         strPath = Dir & "\"
         LocalApplicationData_path = Dir
         error_log_flag = 0
+        ' Mono's LocalApplicationData (JTDX.ini, JTAlert's lastqso.adi)
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Dir)
         Environment.SetEnvironmentVariable("DIGI2THW_DESKTOP", Path.Combine(Dir, "desktop.txt"))
         Environment.SetEnvironmentVariable("DIGI2THW_THW_RECORD", Path.Combine(Dir, "thw_record.txt"))
         Environment.SetEnvironmentVariable("DIGI2THW_SETTIME_FILE", Path.Combine(Dir, "settime.txt"))
@@ -79,6 +81,16 @@ Public Class TestEnv
         File.AppendAllText(FilePath("wsjtx_log.adi"), record & vbLf)
         Invoke(f, "Timer8_sub")
     End Sub
+
+    ''' <summary>Pumps the main window's messages until the condition holds (5 s at most).</summary>
+    Public Shared Function WaitFor(condition As Func(Of Boolean)) As Boolean
+        Dim until = Date.Now.AddSeconds(5)
+        Do Until condition() OrElse Date.Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+        Return condition()
+    End Function
 
     ''' <summary>Ends the main window through the program's own exit, which closes its trace log.</summary>
     Public Shared Sub CloseForm1()
