@@ -8,10 +8,6 @@ Public Class HamlogTests
         TestEnv.CloseForm1()
     End Sub
 
-    Private Function ThwRecord() As String
-        Return File.ReadAllText(env.FilePath("thw_record.txt")).Replace(vbCrLf, "|").Replace(vbLf, "|")
-    End Function
-
     <Fact>
     Public Sub without_THW_the_QSO_is_appended_to_Hamlog_hdb()
         Dim f = env.StartWithWsjtx("")
@@ -30,7 +26,7 @@ Public Class HamlogTests
     Public Sub with_THW_a_DX_QSO_is_sent_as_commands_and_Button1_sends_it_again()
         Dim f = env.StartWithWsjtx(TestEnv.ThwWindows("E8"), "HamlogHdb_auto_save_flag=Yes", "QSL_str=J", "rmks1_koumoku_jun=TX_PWR,LogType,,", "rmks2_koumoku_jun=Comment,,,")
         env.LogQso(f, TestEnv.Adif("K2DEF", "20261205", "1600", "14.075000", "FT8"))
-        Dim sent = ThwRecord()
+        Dim sent = env.ThwRecord()
         Dim record = "K2DEF|K2DEF|26/12/05|16:00U|-10 |-12 |14.074|FT8 ||PM95 |J|||50  WSJT-X|TNX|<end>|"
         Assert.Equal("dwData=0xB0001|K2DEF|<end>|dwData=0x1E|1|<end>|dwData=0x1E|2|<end>|dwData=0xB000F|" & record &
                      "dwData=0x19|4|<end>|dwData=0xB0012|" & record, sent)
@@ -39,7 +35,7 @@ Public Class HamlogTests
 
         File.Delete(env.FilePath("thw_record.txt"))
         f.Button1.PerformClick()
-        Assert.Equal(sent, ThwRecord())
+        Assert.Equal(sent, env.ThwRecord())
     End Sub
 
     <Fact>
@@ -47,6 +43,6 @@ Public Class HamlogTests
         Dim f = env.StartWithWsjtx(TestEnv.ThwWindows("HAMLOG_User list"), "ja_dx_flag_zero=Yes", "time_utc_jst=ja_jst")
         env.LogQso(f, TestEnv.Adif("JA3XYZ", "20261205", "1500", "7.074000", "FT8"))
         Assert.Equal("dwData=0xB0001|JA3XYZ|<end>|dwData=0xB000F|JA3XYZ|JA3XYZ|26/12/06|00:00J|-10 |-12 |7.041|FT8 ||PM95 ||||||<end>|dwData=0x1A|4|<end>|",
-                     ThwRecord())
+                     env.ThwRecord())
     End Sub
 End Class

@@ -50,6 +50,11 @@ Public Class TestEnv
         Return f
     End Function
 
+    ''' <summary>What the THW stand-in received, one "|" a line.</summary>
+    Public Function ThwRecord() As String
+        Return File.ReadAllText(FilePath("thw_record.txt")).Replace(vbCrLf, "|").Replace(vbLf, "|")
+    End Function
+
     Public Const WsjtxWindow As String = "QWidget" & vbTab & "WSJT-X   v2.6.1   by K1JT et al." & vbLf
 
     ''' <summary>THW's main window and its QSO window TForm_A with 16 child windows.</summary>
