@@ -5,7 +5,10 @@ root="$(cd "$(dirname "$0")" && pwd)"
 out="$root/src/bin/Debug/net48"
 dotnet build "$root/src/digi2thw.vbproj" -nologo -v q
 "$root/stubs/prepare.sh" "$out"
-export LANG=ja_JP.UTF-8 MONO_IOMAP=all ComSpec="$root/stubs/cmd.sh"
+export LANG=ja_JP.UTF-8 MONO_IOMAP=all ComSpec="$out/cmd.exe"
+# eQSL, ClubLog, HRDLOG and QRZ cannot be reached here: their requests go to a closed port of this machine
+export http_proxy=http://127.0.0.1:9 https_proxy=http://127.0.0.1:9 no_proxy=
+export FONTCONFIG_FILE="$root/stubs/fonts.conf"
 export DIGI2THW_DESKTOP="${DIGI2THW_DESKTOP:-$out/desktop.txt}"
 export DIGI2THW_THW_RECORD="${DIGI2THW_THW_RECORD:-$out/thw_record.txt}"
 export DIGI2THW_SETTIME_FILE="${DIGI2THW_SETTIME_FILE:-$out/settime.txt}"

@@ -380,19 +380,21 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub DGVClear(ByVal dgv As DataGridView)
 
+        ' 既定の書式は新しい DataGridView のもの (Mono は Nothing を既定に戻さず描画できない)
+        Dim dflt As New DataGridView
         With dgv
             If .Rows.Count > 0 Then
                 .Columns.Clear()
                 .DataSource = Nothing
-                .DefaultCellStyle = Nothing
-                .RowHeadersDefaultCellStyle = Nothing
+                .DefaultCellStyle = dflt.DefaultCellStyle
+                .RowHeadersDefaultCellStyle = dflt.RowHeadersDefaultCellStyle
                 .RowHeadersVisible = True
                 .RowTemplate.Height = 21
-                .ColumnHeadersDefaultCellStyle = Nothing
+                .ColumnHeadersDefaultCellStyle = dflt.ColumnHeadersDefaultCellStyle
                 .ColumnHeadersVisible = True
                 .ColumnHeadersHeight = 23
-                .TopLeftHeaderCell = Nothing
-                .AlternatingRowsDefaultCellStyle = Nothing
+                .TopLeftHeaderCell = dflt.TopLeftHeaderCell
+                .AlternatingRowsDefaultCellStyle = dflt.AlternatingRowsDefaultCellStyle
                 .AdvancedCellBorderStyle.All = DataGridViewAdvancedCellBorderStyle.Single
                 .GridColor = SystemColors.ControlDark
                 .Refresh()

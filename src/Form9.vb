@@ -91,21 +91,23 @@ Public Class Form9
 
     Private Sub DGVClear(ByVal dgv As DataGridView)
 
+        ' 既定の書式は新しい DataGridView のもの (Mono は Nothing を既定に戻さず描画できない)
+        Dim dflt As New DataGridView
         With dgv
             ' A grid with no rows is left as it is. Otherwise columns, data source and styles are
             ' reset to their defaults.
             If .Rows.Count > 0 Then
                 .Columns.Clear()
                 .DataSource = Nothing
-                .DefaultCellStyle = Nothing
-                .RowHeadersDefaultCellStyle = Nothing
+                .DefaultCellStyle = dflt.DefaultCellStyle
+                .RowHeadersDefaultCellStyle = dflt.RowHeadersDefaultCellStyle
                 .RowHeadersVisible = True
                 .RowTemplate.Height = 21
-                .ColumnHeadersDefaultCellStyle = Nothing
+                .ColumnHeadersDefaultCellStyle = dflt.ColumnHeadersDefaultCellStyle
                 .ColumnHeadersVisible = True
                 .ColumnHeadersHeight = 23
-                .TopLeftHeaderCell = Nothing
-                .AlternatingRowsDefaultCellStyle = Nothing
+                .TopLeftHeaderCell = dflt.TopLeftHeaderCell
+                .AlternatingRowsDefaultCellStyle = dflt.AlternatingRowsDefaultCellStyle
                 .AdvancedCellBorderStyle.All = DataGridViewAdvancedCellBorderStyle.Single
                 .GridColor = SystemColors.ControlDark
                 .Refresh()

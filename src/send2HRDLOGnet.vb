@@ -23,6 +23,9 @@ Module send2HRDLOGnet
         Dim url As String
         url = "https://robot.hrdLog.net/NewEntry.aspx"
 
+        ' As in send2ClubLog, a request that fails leaves its message as the reply.
+        Dim resData As String
+        Try
         Dim Req As System.Net.HttpWebRequest = DirectCast(System.Net.WebRequest.Create(url), System.Net.HttpWebRequest)
 
         Req.Method = "POST"
@@ -44,7 +47,10 @@ Module send2HRDLOGnet
         cookieJar.Add(Res.Cookies)
 
         Dim resSt As System.IO.StreamReader = New System.IO.StreamReader(Res.GetResponseStream())
-        Dim resData As String = resSt.ReadToEnd()
+        resData = resSt.ReadToEnd()
+        Catch ex As Exception
+            resData = ex.Message
+        End Try
 
         ' Line breaks are stripped first so the markers are searched in one continuous string.
         buf = Replace(resData, vbCrLf, "")  'Added on Dec 20 2019

@@ -27,9 +27,9 @@ Module send_to_LoTW
 
         'Set Command parameters
         Dim cmd As String = " -d -u -a all -q "
-        ' The path is quoted so a folder name with spaces stays one argument. "/c" makes the shell
+        ' The paths are quoted so a folder name with spaces stays one argument. "/c" makes the shell
         ' exit when the tool finishes.
-        proc.StartInfo.Arguments = "/c """ + tqslPath + """" + cmd + filePathAdidata
+        proc.StartInfo.Arguments = "/c """ + tqslPath + """" + cmd + """" + filePathAdidata + """"
         'Start the Process
         proc.Start()
         Dim output As String = proc.StandardOutput.ReadToEnd

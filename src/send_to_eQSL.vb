@@ -41,9 +41,13 @@ Module send_to_eQSL
         Dim adif_for_eQSL As String = System.Web.HttpUtility.UrlEncode(File2Send)
         Dim url As String = WebUpLoadURL + " " + adif_for_eQSL
 
-        ' Times out after 30000 ms. There is no handler here, so a failed upload throws to the
-        ' caller.
-        My.Computer.Network.UploadFile(ADIFFilePath, url, login_id, login_password, False, 30000)
+        ' Times out after 30000 ms. A failed upload is written to the trace log, so the uploads
+        ' after this one still run.
+        Try
+            My.Computer.Network.UploadFile(ADIFFilePath, url, login_id, login_password, False, 30000)
+        Catch ex As Exception
+            If error_log_flag = 1 Then PrintLine(fileNo40, "          " & ex.Message)
+        End Try
 
     End Sub
 End Module

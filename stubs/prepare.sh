@@ -6,9 +6,14 @@ set -e
 out="$(cd "$1" && pwd)"
 stubs="$(cd "$(dirname "$0")" && pwd)"
 gcc -shared -fPIC -O2 -o "$out/libwinapi_stub.so" "$stubs/winapi_stub.c"
+# Windows' cmd.exe and TQSL: small programs of their own
+for tool in cmd tqsl; do
+  dotnet build "$stubs/$tool/$tool.vbproj" -nologo -v q -o "$stubs/$tool/bin"
+  cp "$stubs/$tool/bin/$tool.exe" "$out/$tool.exe"
+done
 shopt -s nullglob
 for exe in "$out"/*.exe "$out"/*.dll; do
-  case "$exe" in *xunit*|*Microsoft.*|*System.*) continue ;; esac
+  case "$exe" in *xunit*|*Microsoft.*|*System.*|*/cmd.exe|*/tqsl.exe) continue ;; esac
   {
     echo '<configuration>'
     for dll in user32 user32.dll User32.dll USER32.DLL kernel32 kernel32.dll KERNEL32.DLL THWDLL.dll; do
