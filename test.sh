@@ -9,7 +9,7 @@ dotnet build "$root/tests/digi2thw.Tests/digi2thw.Tests.vbproj" -nologo -v q
 export LANG=ja_JP.UTF-8 MONO_IOMAP=all ComSpec="$out/cmd.exe"
 # eQSL, ClubLog, HRDLOG and QRZ cannot be reached here: their requests go to a closed port of this machine
 export http_proxy=http://127.0.0.1:9 https_proxy=http://127.0.0.1:9 no_proxy=
-runner=$(ls "$HOME"/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
+runner=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 run=(mono "$runner" "$out/digi2thw.Tests.dll" -noappdomain -parallel none)
 [ -z "$DISPLAY" ] && run=(xvfb-run -a -s "-screen 0 1024x768x24" "${run[@]}")
 set +e

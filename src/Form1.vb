@@ -187,7 +187,7 @@ Partial Public Class Form1
             PrintLine(fileNo40, "     LocalApplicationData_path : " & LocalApplicationData_path)
         End If
         Check_TThwin_Kidou_flag = 0
-        koumoku_mei(0) = "TX_PWR"
+        koumoku_mei(0) = "TX _PWR"
         koumoku_mei(1) = "QSLMSG"
         koumoku_mei(2) = "Comment"
         koumoku_mei(3) = "LogType"

@@ -24,7 +24,7 @@ Public Class HamlogTests
 
     <Fact>
     Public Sub with_THW_a_DX_QSO_is_sent_as_commands_and_Button1_sends_it_again()
-        Dim f = env.StartWithWsjtx(TestEnv.ThwWindows("E8"), "HamlogHdb_auto_save_flag=Yes", "QSL_str=J", "rmks1_koumoku_jun=TX_PWR,LogType,,", "rmks2_koumoku_jun=Comment,,,")
+        Dim f = env.StartWithWsjtx(TestEnv.ThwWindows("E8"), "HamlogHdb_auto_save_flag=Yes", "QSL_str=J", "rmks1_koumoku_jun=TX _PWR,LogType,,", "rmks2_koumoku_jun=Comment,,,")
         env.LogQso(f, TestEnv.Adif("K2DEF", "20261205", "1600", "14.075000", "FT8"))
         Dim sent = env.ThwRecord()
         Dim record = "K2DEF|K2DEF|26/12/05|16:00U|-10 |-12 |14.074|FT8 ||PM95 |J|||50  WSJT-X|TNX|<end>|"
