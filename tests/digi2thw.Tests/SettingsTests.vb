@@ -5,6 +5,7 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub settings_1_saves_the_log_paths_and_reads_them_back()
+        env.Ini()
         Using f As New Form11
             f.Show()
             f.TextBox2.Text = env.FilePath("wsjtx_log.adi")
@@ -28,6 +29,7 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub settings_3_saves_the_upload_settings_and_reads_them_back()
+        env.Ini()
         Using f As New Form12
             f.Show()
             f.TextBox1.Text = "JA1XYZ"
