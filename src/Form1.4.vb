@@ -626,6 +626,7 @@ Partial Public Class Form1
             Dim fileName As String = strPath + "error_digi2thw_Form1.log"
             If System.IO.File.Exists(fileName) = True Then
                 Dim cFile As New System.IO.FileInfo(fileName)
+                cFile.Delete()
             Else
             End If
         End If

@@ -546,7 +546,7 @@ Public Class Form3
     ''' <summary>
     ''' Records the window bounds, hides this form and stops Form1.Timer8, then shows Form12 modally
     ''' with this form as owner. Control comes back only after Form12 closes, and Form12 is disposed
-    ''' then.
+    ''' then and this form closed; back_flag keeps its FormClosing from running Back_sub again.
     ''' </summary>
     Private Sub Back_sub()
         Form3_Top = Me.Top
@@ -555,6 +555,7 @@ Public Class Form3
         Form3_Width = Me.Width
         save_posi_Form3()
 
+        back_flag = 1
         Me.Hide()
 
 
@@ -563,6 +564,7 @@ Public Class Form3
         Dim myForm = New Form12()
         myForm.ShowDialog(Me)
         myForm.Dispose()
+        Me.Close()
     End Sub
 
     ''' <summary>
@@ -1149,11 +1151,12 @@ Public Class Form3
 
     ''' <summary>
     ''' Saves the bounds, hides this form and stops Form1.Timer8, then shows Form11 modally until it
-    ''' closes.
+    ''' closes, and closes this form.
     ''' </summary>
     Private Sub Config1ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles Config1ToolStripMenuItem.Click
         save_posi_Form3()
 
+        back_flag = 1
         Me.Hide()
 
         Form1.Timer8.Enabled = False
@@ -1161,6 +1164,7 @@ Public Class Form3
         Dim myForm = New Form11()
         myForm.ShowDialog(Me)
         myForm.Dispose()
+        Me.Close()
     End Sub
 
     ''' <summary>
@@ -1169,6 +1173,7 @@ Public Class Form3
     Private Sub Config3ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles Config3ToolStripMenuItem.Click
         save_posi_Form3()
 
+        back_flag = 1
         Me.Hide()
 
         Form1.Timer8.Enabled = False
@@ -1176,6 +1181,7 @@ Public Class Form3
         Dim myForm = New Form12()
         myForm.ShowDialog(Me)
         myForm.Dispose()
+        Me.Close()
     End Sub
 
 End Class

@@ -53,7 +53,7 @@ Public Class Form4
     Form4_Height = CStr(Me.Height)
     Form4_Width = CStr(Me.Width)
     save_posi_Form4()
-    Me.Hide()
+    Me.Close()
   End Sub
 
   Private Sub load_posi_Form4()

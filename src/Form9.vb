@@ -453,7 +453,7 @@ Public Class Form9
     Private Sub DispToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DispToolStripMenuItem.Click
 
         ' Form10 is shown modally with this form's timer stopped. After it closes this form is
-        ' hidden, and the timer stays off.
+        ' closed too, so the next search shows a new one.
         If Form9_disp_flag > 0 Then
             search10_callsign = search9_callsign
             Timer9.Enabled = False
@@ -463,7 +463,7 @@ Public Class Form9
             frmSub10 = New Form10()
             frmSub10.ShowDialog(Me)
             frmSub10.Dispose()
-            Me.Hide()
+            Me.Close()
         End If
 
     End Sub
