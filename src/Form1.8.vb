@@ -370,6 +370,12 @@ Partial Public Class Form1
 
         add_last_QSO_data_to_DataGridView1_sub_new_adif()
 
+        ' WSJT-X の UDP (N1MM) 受信中は、Hamlog への転送とアップロードは read_udp_n1mm_adif_sub がする
+        If udpClient IsNot Nothing And adif_log_file_path = wsjtx_log_path Then
+            string_clear_sub()
+            Exit Sub
+        End If
+
         '''''''''''''''''''''''''''''''''''''''
         ' Hamlog HandyDatabase自動追加 wsjtx add_adif_to_Hamlog_Timer8_sub()
         '

@@ -49,16 +49,23 @@ Public Class FeedTests
     End Sub
 
     <Fact>
-    Public Sub a_QSO_WSJT_X_sends_over_UDP_is_handed_on_once()
+    Public Sub a_QSO_WSJT_X_logs_and_sends_over_UDP_once_or_twice_is_one_row_and_one_Hamlog_record()
         Dim f = env.StartWithWsjtx("", "wsjtx_use_udp_n1mm_to_log=Yes", "send_freq_type=Real_frequency")
-        Dim datagram = Text.Encoding.ASCII.GetBytes(TestEnv.Adif("W1AUDP", "20261208", "0600", "14.074600", "FT8"))
         Using udp As New UdpClient()
-            udp.Send(datagram, datagram.Length, "127.0.0.1", 2333)
-            Assert.True(TestEnv.WaitFor(Function() HdbCount() = 1))
-            udp.Send(datagram, datagram.Length, "127.0.0.1", 2333)
-            TestEnv.WaitFor(Function() HdbCount() > 1)
+            For Each qso In {TestEnv.Adif("W1AUDP", "20261208", "0600", "14.074600", "FT8"), TestEnv.Adif("W2BUDP", "20261208", "0610", "14.074600", "FT8")}
+                Dim n = HdbCount()
+                Dim datagram = Text.Encoding.ASCII.GetBytes(qso)
+                env.LogQso(f, qso)
+                udp.Send(datagram, datagram.Length, "127.0.0.1", 2333)
+                udp.Send(datagram, datagram.Length, "127.0.0.1", 2333)
+                Assert.True(TestEnv.WaitFor(Function() HdbCount() > n))
+            Next
+            TestEnv.WaitFor(Function() HdbCount() > 2)
         End Using
-        Assert.Equal(1, HdbCount())
-        Assert.StartsWith("W1AUDP " & vbTab & "26/12/08" & vbTab & "06:00U", File.ReadAllLines(env.FilePath("Hamlog.hdb"))(0))
+        Dim hdb = File.ReadAllLines(env.FilePath("Hamlog.hdb"))
+        Assert.Equal(2, hdb.Length)
+        Assert.StartsWith("W1AUDP " & vbTab & "26/12/08" & vbTab & "06:00U", hdb(0))
+        Assert.StartsWith("W2BUDP ", hdb(1))
+        Assert.Equal(4, f.DataGridView1.Rows.Count)
     End Sub
 End Class

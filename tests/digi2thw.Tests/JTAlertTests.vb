@@ -9,7 +9,7 @@ Public Class JTAlertTests
     End Sub
 
     <Fact>
-    Public Sub the_QTH_goes_to_Rmk1_only_when_JTAlert_s_last_QSO_is_the_same_call()
+    Public Sub the_name_and_the_QTH_in_Rmk1_go_to_THW_only_when_JTAlert_s_last_QSO_is_the_same_call()
         Directory.CreateDirectory(env.FilePath("HamApps/JA1XYZ/logs"))
         File.WriteAllText(env.FilePath("HamApps/JA1XYZ/logs/lastqso.adi"), "<CALL:5>K4NAM <NAME:4>John <QTH:10>Atlanta GA <MODE:3>FT8 <EOR>" & vbLf)
         Dim f = env.StartWithWsjtx("AutoIt v3 GUI" & vbTab & "JTAlert" & vbLf & TestEnv.ThwWindows("E8"), "send_to_thw_name_from_JTAlert=Yes",
@@ -18,7 +18,7 @@ Public Class JTAlertTests
         env.LogQso(f, TestEnv.Adif("K4NAM", "20261209", "0500", "14.074200", "FT8"))
         Assert.Equal("OK", OK_from_JTAlert)
         Assert.Equal("John", name_from_JTAlert)
-        Assert.Contains("|14.074|FT8 ||PM95 ||||QTH:Atlanta GA||<end>|", env.ThwRecord())
+        Assert.Contains("|14.074|FT8 ||PM95 ||John||QTH:Atlanta GA||<end>|", env.ThwRecord())
 
         File.Delete(env.FilePath("thw_record.txt"))
         env.LogQso(f, TestEnv.Adif("K5OTH", "20261209", "0510", "14.074200", "FT8"))
