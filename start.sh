@@ -6,8 +6,10 @@ out="$root/src/bin/Debug/net48"
 dotnet build "$root/src/digi2thw.vbproj" -nologo -v q
 "$root/stubs/prepare.sh" "$out"
 export LANG=ja_JP.UTF-8 MONO_IOMAP=all ComSpec="$out/cmd.exe"
-# eQSL, ClubLog, HRDLOG and QRZ cannot be reached here: their requests go to a closed port of this machine
-export http_proxy=http://127.0.0.1:9 https_proxy=http://127.0.0.1:9 no_proxy=
+# eQSL, ClubLog, HRDLOG and QRZ cannot be reached here: their stand-in (stubs/logbooks) is the proxy,
+# and its CA is trusted through the Mono store under XDG_CONFIG_HOME
+export DIGI2THW_LOGBOOKS_PORT="${DIGI2THW_LOGBOOKS_PORT:-52080}" XDG_CONFIG_HOME="$out/config"
+export http_proxy=http://127.0.0.1:$DIGI2THW_LOGBOOKS_PORT https_proxy=http://127.0.0.1:$DIGI2THW_LOGBOOKS_PORT no_proxy=
 export FONTCONFIG_FILE="$root/stubs/fonts.conf"
 export DIGI2THW_DESKTOP="${DIGI2THW_DESKTOP:-$out/desktop.txt}"
 export DIGI2THW_THW_RECORD="${DIGI2THW_THW_RECORD:-$out/thw_record.txt}"
@@ -18,4 +20,7 @@ if [ -z "$DISPLAY" ]; then
   export DISPLAY=:99
   sleep 1
 fi
-exec mono "$out/digi2thw.exe" "$@"
+mono "$out/logbooks.exe" &
+logbooks=$!
+trap 'kill $logbooks' EXIT
+mono "$out/digi2thw.exe" "$@"

@@ -1,4 +1,4 @@
-''' <summary>Form10's QSO list, the LoTW hand-over (Send2LOTW menu and after each QSO), the other uploads, and Form4's time request.</summary>
+''' <summary>Form10's QSO list, the LoTW hand-over (Send2LOTW menu and after each QSO), and Form4's time request.</summary>
 Public Class ToolsTests
     Implements IDisposable
 
@@ -28,15 +28,10 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
-    Public Sub Send2LOTW_and_a_new_QSO_go_to_LoTW_through_TQSL_and_the_other_uploads_end_on_their_error_path()
-        Dim f = env.StartWithWsjtx("", "tqslPath=" & Path.Combine(TestEnv.ExeDir, "tqsl.exe"),
-                                   "auto_sent_to_LoTW=Yes", "auto_sent_to_ClubLog=Yes", "ClubLog_password=pw",
-                                   "auto_sent_to_eQSL=Yes", "login_password=pw", "auto_sent_to_HRDLOGnet=Yes",
-                                   "HRDLOGnet_UploadCode=code", "auto_sent_to_QRZcomLogbook=Yes", "QRZcomLogbook_API_key=key")
+    Public Sub Send2LOTW_and_a_new_QSO_go_to_LoTW_through_TQSL()
+        Dim f = env.StartWithWsjtx("", "tqslPath=" & Path.Combine(TestEnv.ExeDir, "tqsl.exe"), "auto_sent_to_LoTW=Yes")
         env.LogQso(f, TestEnv.Adif("K3UPL", "20261212", "0220", "14.074500", "FT8"))
         Assert.Contains("<call:5>K3UPL", File.ReadAllText(env.FilePath("tqsl_record.txt")))
-        Assert.Contains("<call:5>K3UPL", File.ReadAllText(env.FilePath("not_send_to_ClubLog.adi")))
-        Assert.Contains("<call:5>K3UPL", File.ReadAllText(env.FilePath("send_to_eQSL.adi")))
 
         File.Delete(env.FilePath("tqsl_record.txt"))
         f.Send2LOTWToolStripMenuItem.PerformClick()
