@@ -280,7 +280,8 @@ Partial Public Class Form1
         Next
 
         ' A log whose program is not running is still counted and its last entry kept as a
-        ' baseline. The greyed-out label shows that program is idle.
+        ' baseline. The greyed-out label shows that program is idle. The shared last entry and the
+        ' running program's name are left to the program that runs.
         If wsjtx_flag = 0 Then
             If IO.File.Exists(wsjtx_log_path) Then
                 Label11.Text = "WSJT-X 起動していない"
@@ -290,11 +291,10 @@ Partial Public Class Form1
                 Label12.Text = Microsoft.VisualBasic.Right("     " & adif_counts.ToString, 6) & " 件"
                 Label12.Enabled = False
                 wsjtx_last_adif_rec_mae = wsjtx_rec
-                last_qso_data_adif = adif_last_str
-                ft8_str_last = adif_last_str
+                If kidou_exe_name = "" Then last_qso_data_adif = adif_last_str
+                If kidou_exe_name = "" Then ft8_str_last = adif_last_str
                 ft8_str_last_wsjtx = adif_last_str
-                kidou_exe_name = ""
-                Label9.Text = ""
+                If kidou_exe_name = "" Then Label9.Text = ""
             End If
         End If
         If JTDX_flag = 0 Then
@@ -304,13 +304,12 @@ Partial Public Class Form1
                 count_adif_sub()
                 jtdx_rec = adif_counts
                 jtdx_last_adif_rec_mae = jtdx_rec
-                last_qso_data_adif = adif_last_str
-                ft8_str_last = adif_last_str
+                If kidou_exe_name = "" Then last_qso_data_adif = adif_last_str
+                If kidou_exe_name = "" Then ft8_str_last = adif_last_str
                 ft8_str_last_jtdx = adif_last_str
                 Label14.Text = Microsoft.VisualBasic.Right("     " & adif_counts.ToString, 6) & " 件"
                 Label14.Enabled = False
-                kidou_exe_name = ""
-                Label9.Text = ""
+                If kidou_exe_name = "" Then Label9.Text = ""
             End If
         End If
         If js8call_flag = 0 Then
@@ -322,19 +321,18 @@ Partial Public Class Form1
                 count_adif_sub()
                 js8call_rec = adif_counts
                 js8call_last_adif_rec_mae = js8call_rec
-                last_qso_data_adif = adif_last_str
+                If kidou_exe_name = "" Then last_qso_data_adif = adif_last_str
                 ft8_str_last_js8call = adif_last_str
-                ft8_str_last = adif_last_str
+                If kidou_exe_name = "" Then ft8_str_last = adif_last_str
                 If js8call_mshv_disp_flag = "Yes" Then
                     Label15.Text = Microsoft.VisualBasic.Right("     " & adif_counts.ToString, 6) & " 件"
                     Label15.Enabled = False
                 End If
-                kidou_exe_name = ""
-                Label9.Text = ""
+                If kidou_exe_name = "" Then Label9.Text = ""
             End If
         End If
         If mshv_flag = 0 Then
-            If IO.File.Exists(mshv_log_path) Then
+            If IO.File.Exists(mshv_log_path) AndAlso IO.File.ReadAllLines(mshv_log_path).Length >= 4 Then
                 If js8call_mshv_disp_flag = "Yes" Then
                     Label16.Text = "MSHV 起動していない"
                 End If
@@ -342,19 +340,18 @@ Partial Public Class Form1
                 Dim lines As String()
                 lines = IO.File.ReadAllLines(mshv_log_path, Encoding.Default)
                 lineCount = lines.Count
-                ' The fourth line from the end is taken as the last entry, so the file needs at
-                ' least four lines.
-                ft8_str_last = lines(lineCount - 4)
+                ' The fourth line from the end is taken as the last entry; a shorter log is left
+                ' out above.
+                If kidou_exe_name = "" Then ft8_str_last = lines(lineCount - 4)
                 mshv_rec = lineCount
                 mshv_last_adif_rec_mae = mshv_rec
-                last_qso_data_adif = lines(lineCount - 4)
+                If kidou_exe_name = "" Then last_qso_data_adif = lines(lineCount - 4)
                 ft8_str_last_mshv = lines(lineCount - 4)
                 If js8call_mshv_disp_flag = "Yes" Then
                     Label17.Text = Microsoft.VisualBasic.Right("     " & mshv_rec.ToString, 6) & " 件"
                     Label17.Enabled = False
                 End If
-                kidou_exe_name = ""
-                Label9.Text = ""
+                If kidou_exe_name = "" Then Label9.Text = ""
             End If
         End If
 

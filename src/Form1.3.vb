@@ -68,6 +68,7 @@ Partial Public Class Form1
             End If
             MessageBox.Show(strPath & "cty_dir.csv がありません！")
             Application.Exit()
+            Exit Sub
         End If
 
         If error_log_flag = 1 Then
@@ -151,11 +152,11 @@ Partial Public Class Form1
             tmp3 = vbCrLf
             tmp4 = "現在の設定では TCPConnectio は使えません。" & vbCrLf
             tmp5 = "使うには JTDX 側を　true　にする必要があります。" & vbCrLf
-            tmp3 = "TCP 機能を使わなくても Hamlog に転送出来ます。" & vbCrLf & vbCrLf
+            tmp6 = "TCP 機能を使わなくても Hamlog に転送出来ます。" & vbCrLf & vbCrLf
 
-            tmp6 = "TCPConnectio を使わないで処理を続行しますか？"
+            tmp7 = "TCPConnectio を使わないで処理を続行しますか？"
 
-            tmp = tmp1 & tmp2 & tmp3 & tmp4 & tmp5 & tmp6
+            tmp = tmp1 & tmp2 & tmp3 & tmp4 & tmp5 & tmp6 & tmp7
 
             ret = MessageBox.Show(tmp, "質問", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
             If ret = DialogResult.Yes Then
@@ -381,11 +382,9 @@ Partial Public Class Form1
             Do While objReader8.Peek() <> -1
                 line_read2 = objReader8.ReadLine()
 
-                If error_log_flag = 1 Then
-                    If InStr(line_read2, "SendToHamlog=true") > 0 Then
-                        jtdx_ini_SendToHamlog_flag = 1
-                        Exit Do
-                    End If
+                If InStr(line_read2, "SendToHamlog=true") > 0 Then
+                    jtdx_ini_SendToHamlog_flag = 1
+                    Exit Do
                 End If
             Loop
             objReader8.Close()
@@ -397,11 +396,9 @@ Partial Public Class Form1
             Do While objReader8.Peek() <> -1
                 line_read4 = objReader8.ReadLine()
 
-                If error_log_flag = 1 Then
-                    If InStr(line_read4, "SendToHamlog=true") > 0 Then
-                        digi2thw_ini_SendToHamlog_flag = 1
-                        Exit Do
-                    End If
+                If InStr(line_read4, "SendToHamlog=true") > 0 Then
+                    digi2thw_ini_SendToHamlog_flag = 1
+                    Exit Do
                 End If
             Loop
             objReader8.Close()

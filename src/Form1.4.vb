@@ -78,7 +78,7 @@ Partial Public Class Form1
                                     ' count reuses adif_log_file_path and adif_counts.
                                     Timer8_sub_wsjtx()
                                 End If
-                                If IO.File.Exists(adif_log_file_path) Then
+                                If IO.File.Exists(jtdx_log_path) Then
                                     adif_log_file_path = jtdx_log_path
                                     count_adif_sub()
                                     jtdx_rec = adif_counts
@@ -223,13 +223,13 @@ Partial Public Class Form1
                     If js8call_mshv_disp_flag = "Yes" Then
                         Label16.Text = buf1
                     End If
-                    If IO.File.Exists(mshv_log_path) Then
+                    If IO.File.Exists(mshv_log_path) AndAlso IO.File.ReadAllLines(mshv_log_path).Length >= 4 Then
                         Dim allLines As String() = IO.File.ReadAllLines(mshv_log_path, System.Text.Encoding.Default)
                         Dim i_n = allLines.Count()
                         mshv_flag = 1
                         ' The last record is taken to be the fourth line from the end. For
                         ' example, 11 lines give index 7 and mshv_rec = 7. A file with fewer than
-                        ' four lines makes this index negative.
+                        ' four lines is left until it has them.
                         ft8_str_last = allLines(i_n - 4)
                         last_qso_data_adif = ft8_str_last
                         ft8_str_last_mshv = ft8_str_last
@@ -414,8 +414,8 @@ Partial Public Class Form1
 
         log_type_mae = log_type
         DataGridView1.Visible = False
-        DataGridView1.DefaultCellStyle.Font = New System.Drawing.Font("MSゴシック", 9)
         DGVClear(DataGridView1)
+        DataGridView1.DefaultCellStyle.Font = New System.Drawing.Font("MSゴシック", 9)
         If DataGridView1.Rows.Count > 2 Then
             DataGridView1.Columns.Clear()
             DataGridView1.DataSource = Nothing
@@ -499,13 +499,16 @@ Partial Public Class Form1
 
 
         buf = ""
-        For ii = 1 To 6
-            ' Rows.Count - 2 skips the new-row placeholder that the grid shows by default, leaving
-            ' the last data row. The result is Date,Time,Callsign,Freq,Mode,His,My joined by
-            ' commas.
-            buf = buf & (DataGridView1.Item(ii, DataGridView1.Rows.Count - 2).Value) & ","
-        Next ii
-        buf = buf & (DataGridView1.Item(7, DataGridView1.Rows.Count - 2).Value)
+        ' An empty list has no last contact to record.
+        If DataGridView1.Rows.Count >= 2 Then
+            For ii = 1 To 6
+                ' Rows.Count - 2 skips the new-row placeholder that the grid shows by default,
+                ' leaving the last data row. The result is Date,Time,Callsign,Freq,Mode,His,My
+                ' joined by commas.
+                buf = buf & (DataGridView1.Item(ii, DataGridView1.Rows.Count - 2).Value) & ","
+            Next ii
+            buf = buf & (DataGridView1.Item(7, DataGridView1.Rows.Count - 2).Value)
+        End If
         DataGridView1_last_qso_data = buf
         wsjtx_log_last_QSO_data_str_mae = buf
         kidou_ji_flag = 1

@@ -270,7 +270,6 @@ Partial Public Class Form1
             Else
                 freq_thw = ""
             End If
-            freq_thw = freq_adi
             'mode
             mode_thw = mode_adi
             'code_thw

@@ -226,8 +226,12 @@ Partial Public Class Form1
         End If
         ' When the record number read before and after the append is the same, no record was
         ' added, so the contact falls back to the manual transfer path.
-        If recno_mae = recno_ato Then
+        ' That fallback comes back here, so it is taken once for a contact.
+        Static in_manual_transfer As Boolean
+        If recno_mae = recno_ato And Not in_manual_transfer Then
+            in_manual_transfer = True
             Manual_transfer_to_hdb_sub()
+            in_manual_transfer = False
         End If
     End Sub
     Private Sub Timer2_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer2.Tick
@@ -271,9 +275,12 @@ Partial Public Class Form1
                 FileClose(fileNo5)
 
                 adif_log_HamlogHdb_last = LocalApplicationData_path & "\JTDX\org\wsjtx_log.adi"
-                FileOpen(fileNo5, adif_log_HamlogHdb_last, OpenMode.Append)
-                PrintLine(fileNo5, last_qso_data_adif)
-                FileClose(fileNo5)
+                ' The copy is kept only where JTDX has its org folder.
+                If Directory.Exists(LocalApplicationData_path & "\JTDX\org") Then
+                    FileOpen(fileNo5, adif_log_HamlogHdb_last, OpenMode.Append)
+                    PrintLine(fileNo5, last_qso_data_adif)
+                    FileClose(fileNo5)
+                End If
 
                 If auto_sent_to_eQSL = "Yes" Then
                     Thread.Sleep(200)
@@ -305,12 +312,12 @@ Partial Public Class Form1
                     Call send_to_LoTW.send_to_LoTW_sub()
                 End If
 
+                ' Shows "false" when the JTDX.ini file is missing or has no EnableTCPConnection
+                ' line.
+                buf = "false"
                 If File.Exists(LocalApplicationData_path & "\JTDX\JTDX.ini") = True Then
                     fileName4 = LocalApplicationData_path & "\JTDX\JTDX.ini"
                     Dim objReader As New System.IO.StreamReader(fileName4, System.Text.Encoding.Default)
-                    ' Shows "false" when the JTDX.ini file is present but has no
-                    ' EnableTCPConnection line.
-                    buf = "false"
                     Do While objReader.Peek() <> -1
                         tmp = objReader.ReadLine()
                         If InStr(tmp, "EnableTCPConnection=") > 0 Then

@@ -45,7 +45,8 @@ Partial Public Class Form1
                 fp4 = 1
             End If
 
-            If (fp1 + fp2 + fp3 + fp4) = 0 Then
+            ' A record has at least eleven fields; blank and shorter lines are passed over.
+            If (fp1 + fp2 + fp3 + fp4) = 0 And UBound(tmp.Split(";"c)) >= 10 Then
                 adif_sub_str = tmp
                 Dim buf_ary(0) As String
                 buf_ary(0) = ";"
@@ -100,6 +101,8 @@ Partial Public Class Form1
                         mode_adi = "JT65C"
                     Case "21" '2022/11/13 mshv 005  추가
                         mode_adi = "PI4"
+                    Case Else
+                        mode_adi = ""
                 End Select
 
                 bbuf = Trim(ymd_adi) & ","
@@ -416,7 +419,12 @@ Partial Public Class Form1
 
 
             If str_adi <> wsjtx_use_udp_n1mm_to_log_str_mae Then
-                read_udp_n1mm_adif_sub()
+                ' A failed hand-on must not stop the receiving started again below.
+                Try
+                    read_udp_n1mm_adif_sub()
+                Catch ex As Exception
+                    If error_log_flag = 1 Then PrintLine(fileNo40, "          read_udp_n1mm_adif_sub : " & ex.Message)
+                End Try
             End If
             wsjtx_use_udp_n1mm_to_log_str_mae = str_adi
 

@@ -141,6 +141,8 @@ Partial Public Class Form1
 
                         ElseIf InStr("<" & buf, "<name:") > 0 Or InStr("<" & buf, "<NAME:") > 0 Then
                             name_adi = SplitText1(1)
+                            ' JTAlert's name, shown with the contact in Label10.
+                            name_from_JTAlert = SplitText1(1)
 
                         ElseIf InStr("<" & buf, "<gridsquare:") > 0 Or InStr("<" & buf, "<GRIDSQUARE:") > 0 Then
                             gl_adi = SplitText1(1)

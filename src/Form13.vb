@@ -24,7 +24,7 @@ Public Class Form13
             ServicePointManager.Expect100Continue = False
 
             ' Create webRequest
-            Dim webReq As HttpWebRequest = CType(HttpWebRequest.Create("http://logbook.qrz.com/api"), HttpWebRequest)
+            Dim webReq As HttpWebRequest = CType(HttpWebRequest.Create("https://logbook.qrz.com/api"), HttpWebRequest)
 
             ' Create POST data and convert it to a byte array.
             Dim callsign = "callsign=" & QRZcomLogbook_callsign & "&"
@@ -60,6 +60,7 @@ Public Class Form13
             Dim httpResponse As HttpWebResponse = CType(webReq.GetResponse(), HttpWebResponse)
             Dim result = New StreamReader(httpResponse.GetResponseStream()).ReadToEnd()
             buf = result.ToString
+            httpResponse.Close()
 
             ' Close
             webReq = Nothing
@@ -88,7 +89,7 @@ Public Class Form13
         ServicePointManager.Expect100Continue = False
 
         ' Create webRequest
-        Dim webReq As HttpWebRequest = CType(HttpWebRequest.Create("http://logbook.qrz.com/api"), HttpWebRequest)
+        Dim webReq As HttpWebRequest = CType(HttpWebRequest.Create("https://logbook.qrz.com/api"), HttpWebRequest)
 
         ' Create POST data and convert it to a byte array.
         Dim callsign = "callsign=" & QRZcomLogbook_callsign & "&"
@@ -107,7 +108,7 @@ Public Class Form13
         Dim binaryData As Byte() = enc.GetBytes(sendData)
 
         'Create request
-        url = "http://logbook.qrz.com/api"
+        url = "https://logbook.qrz.com/api"
         Dim req As HttpWebRequest = CType(WebRequest.Create(url), HttpWebRequest)
         'Method
         req.Method = "POST"
@@ -121,6 +122,7 @@ Public Class Form13
         'Content-Length header
         req.ContentLength = binaryData.Length
         'Write data
+        Try
         Dim reqStream As Stream = req.GetRequestStream()
         reqStream.Write(binaryData, 0, binaryData.Length)
         reqStream.Close()
@@ -134,9 +136,14 @@ Public Class Form13
         Dim resStream As StreamReader =
             New StreamReader(res.GetResponseStream())
         Dim responseData As String = resStream.ReadToEnd()
+        res.Close()
 
         ' Line breaks are removed so the reply reads as a single line.
         buf = Replace(responseData, vbCrLf, "")
+        Catch ex As Exception
+            ' As in Button1, a failure leaves its message as the reply.
+            buf = ex.Message
+        End Try
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
@@ -175,8 +182,9 @@ Public Class Form13
         fileLines = File.ReadAllLines(mshv_log_path, Encoding.Default)
         ' 配列のカウントを行数に代入
         lines = fileLines.Count
+        ' The entry is taken four lines before the end, so a shorter file shows nothing.
+        If lines < 4 Then Exit Sub
         mshv_flag = 1
-        ' The entry is taken four lines before the end, so the file needs at least four lines.
         ft8_str_last = fileLines(lines - 4)
         last_qso_data_adif = ft8_str_last
         ft8_str_last_mshv = ft8_str_last
@@ -193,8 +201,7 @@ Public Class Form13
         Dim strs2 As String(), dlmtr2 As String()
         dlmtr2 = {";"}
         strs2 = ft8_str_last.Split(dlmtr2, StringSplitOptions.None)
-        ' Field 5 holds a numeric mode code, and any code not listed leaves mode_adi at its
-        ' previous value.
+        ' Field 5 holds a numeric mode code, and any code not listed leaves mode_adi empty.
         Select Case strs2(5)
             Case "17" : mode_adi = "MSK144"
             Case "23" : mode_adi = "MSKMS"
@@ -210,6 +217,7 @@ Public Class Form13
             Case "19" : mode_adi = "JT65B"
             Case "20" : mode_adi = "JT65C"
             Case "21" : mode_adi = "PI4"
+            Case Else : mode_adi = ""
         End Select
         ' The entry needs at least ten ";"-separated fields.
         Label5.Text = strs2(4) & "," & mode_adi & "," & strs2(9)
@@ -224,8 +232,8 @@ Public Class Form13
         lines = fileLines.Count
         Label7.Text = lines.ToString
 
-        ' An empty file gives a count of 0, and reading index -1 then throws.
-        Label9.Text = fileLines(lines - 1)
+        ' An empty file has no last line to show.
+        If lines > 0 Then Label9.Text = fileLines(lines - 1)
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click

@@ -350,13 +350,13 @@ Public Class Form3
         ToolTip1.SetToolTip(Me.GroupBox5, "Hamlow.exe のＱＳＬ欄の初期値、半角で３文字まで")
         ToolTip1.SetToolTip(Me.GroupBox3, "Hamlog.hdb に転送する時間の設定")
 
+        buf = "false"
         If File.Exists(LocalApplicationData_path & "\JTDX\JTDX.ini") = True Then
             fileName4 = LocalApplicationData_path & "\JTDX\JTDX.ini"
             Dim cReader As New System.IO.StreamReader(fileName4, System.Text.Encoding.Default)
-            buf = "false"
             ' Only the first line containing EnableTCPConnection= is used.
-            ' "EnableTCPConnection=true" appears as TRUE in the title, and if the key is missing
-            ' buf stays "false".
+            ' "EnableTCPConnection=true" appears as TRUE in the title, and if the key or the file
+            ' is missing buf stays "false".
             Do Until cReader.Peek() = -1
                 tmp = cReader.ReadLine()
                 If InStr(tmp, "EnableTCPConnection=") > 0 Then
@@ -367,8 +367,6 @@ Public Class Form3
 
             cReader.Close()
         End If
-        ' buf is shared by the whole program. When JTDX.ini does not exist, the title shows
-        ' whatever buf last held.
         Me.Text = " 設定－２  :  JTDX.exe EnableTCPConnection : " & UCase(buf)
 
         ' Puts the caret at the end so that long paths show their file name.
@@ -462,8 +460,8 @@ Public Class Form3
         End If
 
         ' Builds the suffix for Form1's title, such as "Use : JTDX + WSJT-X". When both log types
-        ' are empty, buf still holds the time text set above, and that text is what gets appended
-        ' to the title.
+        ' are empty, nothing is appended.
+        buf = ""
         If log_type_jtdx = "" And log_type_wsjtx <> "" Then
             buf = "Use : " & log_type_wsjtx
         End If
@@ -527,6 +525,7 @@ Public Class Form3
             Form1.Text = " digi2thw.exe   ver " & ver
         End If
 
+        buf = ""
         If log_type_jtdx = "" And log_type_wsjtx <> "" Then
             buf = "Use : " & log_type_wsjtx
         End If

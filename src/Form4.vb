@@ -27,7 +27,7 @@ Public Class Form4
     stime.wMinute = dt.Minute
     stime.wSecond = dt.Second
     stime.wMiliseconds = dt.Millisecond
-    SetLocalTime(stime)
+    If Not SetLocalTime(stime) Then MessageBox.Show("時刻を変更できませんでした。")
   End Sub
 
   Private Sub Form4_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -104,7 +104,8 @@ Public Class Form4
 
   Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
     '日付を取得
-    now_ = Now.ToString
+    Dim now_dt As Date = Now
+    now_ = now_dt.ToString
     Dim spstr As String() = {" "} : Dim s_ As String : Dim sparray() As String
     s_ = now_
     ' This expects Now.ToString to print "year/month/day hour:minute:second" with a single space
@@ -126,18 +127,15 @@ Public Class Form4
     fp3 = CInt(sparray1(0))
     fp4 = CInt(sparray1(1))
     fp5 = CInt(sparray1(2))
-    Dim chg As Integer
+    Dim chg As Double
 
-    ' The control's decimal value is rounded to whole seconds on assignment, with halves going to
-    ' the even number, so 0.3 gives 0, 1.5 gives 2 and 2.5 gives 2.
+    ' The step keeps its tenths of a second, e.g. 0.3.
     chg = NumericUpDown1.Value
 
-    fp5 = fp5 + chg
-
-    ' Build the time with zero seconds and then add them, because fp5 can fall outside 0 to 59.
-    ' AddSeconds carries into the minute, hour or day, e.g. 12:30:58 with a step of 3 gives fp5 =
-    ' 61 and 12:31:01.
-    set_dt = New Date(fp0, fp1, fp2, fp3, fp4, 0).AddSeconds(fp5)
+    ' Build the time with zero seconds and then add them, because fp5 + chg can fall outside 0 to
+    ' 59. AddSeconds carries into the minute, hour or day, e.g. 12:30:58 with a step of 3 gives 61
+    ' and 12:31:01. The present milliseconds are kept.
+    set_dt = New Date(fp0, fp1, fp2, fp3, fp4, 0).AddSeconds(fp5 + chg).AddMilliseconds(now_dt.Millisecond)
     SetNowDateTime(set_dt)
   End Sub
 

@@ -308,6 +308,9 @@ Public Class Form9
                             band_fp = 11
                         Case 1260 <= Val(aband) And Val(aband) <= 1300
                             band_fp = 12
+                        Case Else
+                            ' A band that the table has no row for is not marked.
+                            Continue While
                     End Select
 
                     Select Case amode
@@ -317,6 +320,8 @@ Public Class Form9
                             mode_fp = 1
                         Case "JT65"
                             mode_fp = 2
+                        Case Else
+                            Continue While
                     End Select
                     ' This counts the contacts per band and mode. Only whether a count is above
                     ' zero is used below.

@@ -24,7 +24,8 @@ Module MSHV
             If InStr(tmp, "[END; LOG FILE", CompareMethod.Binary) > 0 Then fp2 = 1
             If InStr(tmp, "default_w", CompareMethod.Binary) > 0 Then fp3 = 1
             If InStr(tmp, "default_h", CompareMethod.Binary) > 0 Then fp4 = 1
-            If fp1 + fp2 + fp3 + fp4 = 0 Then
+            ' A record has at least eleven fields; blank and shorter lines are passed over.
+            If fp1 + fp2 + fp3 + fp4 = 0 And UBound(tmp.Split(";"c)) >= 10 Then
 
                 adif_sub_str = tmp
 
@@ -52,14 +53,13 @@ Module MSHV
                 ' gives, for example, 50313 to 50.313.
                 Dim freq_adi1 As Long = Val(sp(10))
                 Dim freq_adi2 As Single = freq_adi1 / 1000
-                Dim tmp_str As String = freq_adi2.ToString
-                ' ToString follows the current culture, so the split assumes "." as the decimal
-                ' separator. sp2(1) must exist, so the quotient needs a fractional part.
+                Dim tmp_str As String = freq_adi2.ToString(Globalization.CultureInfo.InvariantCulture)
+                ' A whole number of MHz has no fractional part, and gets ".000".
                 Dim sp2() As String = tmp_str.Split(".")
-                freq_adi = sp2(0) & "." & sp2(1)
+                freq_adi = sp2(0) & "." & If(sp2.Length > 1, sp2(1), "000")
 
 
-                ' An unlisted code leaves mode_adi holding the previous record's mode.
+                ' An unlisted code leaves mode_adi empty.
                 Select Case sp(5)
                     Case "17" '//MSK144
                         mode_adi = "MSK144"
@@ -89,6 +89,8 @@ Module MSHV
                         mode_adi = "JT65C"
                     Case "21" '//PI4
                         mode_adi = "PI4"
+                    Case Else
+                        mode_adi = ""
                 End Select
 
 
@@ -118,7 +120,8 @@ Module MSHV
 
     ''' <summary>
     ''' Parses only the latest log line into the shared fields, using the same layout as the CSV
-    ''' reader. A marker line leaves the previous values in place.
+    ''' reader. A marker line or a line of fewer than eleven fields leaves the previous values in
+    ''' place.
     ''' </summary>
     Public Sub read_mshv_sub()
 
@@ -138,7 +141,7 @@ Module MSHV
         If InStr(tmp, "[END; LOG FILE", CompareMethod.Binary) > 0 Then fp2 = 1
         If InStr(tmp, "default_w", CompareMethod.Binary) > 0 Then fp3 = 1
         If InStr(tmp, "default_h", CompareMethod.Binary) > 0 Then fp4 = 1
-        If fp1 + fp2 + fp3 + fp4 = 0 Then
+        If fp1 + fp2 + fp3 + fp4 = 0 And UBound(sp1) >= 10 Then
 
             adif_sub_str = tmp
 
@@ -159,9 +162,9 @@ Module MSHV
             Dim vdp1 As String = sp(10)
             Dim freq_adi1 As Long = Val(sp(10))
             Dim freq_adi2 As Single = freq_adi1 / 1000
-            Dim tmp_str As String = freq_adi2.ToString
+            Dim tmp_str As String = freq_adi2.ToString(Globalization.CultureInfo.InvariantCulture)
             Dim sp2() As String = tmp_str.Split(".")
-            freq_adi = sp2(0) & "." & sp2(1)
+            freq_adi = sp2(0) & "." & If(sp2.Length > 1, sp2(1), "000")
 
 
             Select Case sp(5)
@@ -193,6 +196,8 @@ Module MSHV
                     mode_adi = "JT65C"
                 Case "21" '//PI4
                     mode_adi = "PI4"
+                Case Else
+                    mode_adi = ""
             End Select
 
 

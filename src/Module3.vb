@@ -43,15 +43,14 @@ Module Module3
     End Sub
 
     ''' <summary>
-    ''' Only D:\MSHV\ is searched. If that folder is missing, GetFiles throws and nothing here
-    ''' catches it.
+    ''' Only D:\MSHV\ is searched. If that folder is missing, no log is found.
     ''' </summary>
     Public Sub search_log_sub()
 
         '環境変数がMSHVのログファイルの所在をしているか、
         'ユーザーに指定させたいから。そのため Form9_Vliad() から移動してなくした。
         '2024/5/10
-        GetAllFiles("D:\MSHV\")
+        If System.IO.Directory.Exists("D:\MSHV\") Then GetAllFiles("D:\MSHV\")
 
     End Sub
 

@@ -93,7 +93,8 @@ Module Module4
     Public qrg_list_ary_freq_e(100) As String
 
     ''' <summary>
-    ''' Loads qrg_list.csv into the three parallel arrays. Lines starting with ";" are skipped.
+    ''' Loads qrg_list.csv into the three parallel arrays. Lines starting with ";" and blank lines
+    ''' are skipped.
     ''' Every other line needs the form "qrg,start-end", and a line without the comma or the dash
     ''' throws.
     ''' </summary>
@@ -110,7 +111,7 @@ Module Module4
 
             tmp = Reader.ReadLine()
 
-            If Left(tmp, 1) <> ";" Then
+            If Left(tmp, 1) <> ";" And Trim(tmp) <> "" Then
                 Dim csvData_1() As String = tmp.Split(CChar(","))
                 qrg_list_ary_qrg(qrg_list_ary_fp) = Trim(csvData_1(0))
                 Dim csvData_2() As String = csvData_1(1).Split(CChar("-"))

@@ -87,7 +87,7 @@ Module Module8
 
         Reader.Close()
 
-        FileClose(fileNo10)
+        FileClose(fileNo1)
 
     End Sub
 

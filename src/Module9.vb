@@ -303,8 +303,9 @@ Module Module9
         TForm_A_qth_flag = 0
         ' TForm_A_ary is zero-based while its entries are numbered from 1, so Item(7) holds the "8
         ' strTitle :" entry, Item(11) the 12th and Item(15) the 16th. These fixed positions depend
-        ' on the order in which child windows are enumerated, and the list must hold at least 16
-        ' entries because this sub has no error handler.
+        ' on the order in which child windows are enumerated. With fewer than 16 entries, such as
+        ' when the window is not open, nothing is found.
+        If TForm_A_ary.Count < 16 Then Exit Sub
         tmp1 = TForm_A_ary.Item(7)
         If Trim(tmp1) <> "" Then
             If InStr(tmp1, "8 strTitle :") > 0 Then

@@ -158,12 +158,9 @@ Module Send_to_THW
             PrintLine(fileNo40, "Module Send_to_THW : Private Sub set_to_bbuf_sub()")
         End If
 
-        ' These three fields are cleared every time bbuf is packed; only the name that JTAlert gave
-        ' for this call (send_to_THW_sub_1) is put back.
-        code_thw = ""           ' コードを空にし、QTHにデータをセットする。
-        name_thw = ""           ' $#$#$#$#$# get_from_TForm でname_thw, qth_thw がセットされる $#$#$#$#$$ ''''' 2022/10/08
-        qth_thw = ""
-        If OK_from_JTAlert = "OK" Then name_thw = name_from_JTAlert
+        ' Code, name and QTH go as the callers left them; only the name that JTAlert gave for this
+        ' call (send_to_THW_sub_1) is put back.
+        If send_to_thw_name_from_JTAlert = "Yes" And OK_from_JTAlert = "OK" Then name_thw = name_from_JTAlert
 
         ' Fifteen fields, one per line in this fixed order, with no line break after the last. The
         ' call appears twice, once as given and once in upper case. Reordering moves every later

@@ -49,6 +49,8 @@ Module Time_adjustment
 
         '送信
         udp.Send(ntpData, ntpData.Length)
+        ' A lost request or reply ends the wait after 5 s with an exception.
+        udp.Client.ReceiveTimeout = 5000
         '受信
         Dim response As Byte() = udp.Receive(localEP)
 

@@ -225,15 +225,15 @@ Module cty_dat
             Try
 
                 ' CQ誌DXコンでは /P /QRP /MM を認めている
-                buf = Replace(buf, "/P", "")
-                ' Replace removes these anywhere in the call. "/MM" must go before "/M", or "/MM"
-                ' would leave a stray "M".
-                buf = Replace(buf, "/QRP", "")
-                buf = Replace(buf, "/MM", "")
-                buf = Replace(buf, "/AM", "")
-                buf = Replace(buf, "/M", "")
+                buf = Text.RegularExpressions.Regex.Replace(buf, "/P$", "")
+                ' These are removed only at the end of the call, so a prefix such as "/PJ2" or
+                ' "/4X" stays. "/MM" must go before "/M", or "/MM" would leave a stray "M".
+                buf = Text.RegularExpressions.Regex.Replace(buf, "/QRP$", "")
+                buf = Text.RegularExpressions.Regex.Replace(buf, "/MM$", "")
+                buf = Text.RegularExpressions.Regex.Replace(buf, "/AM$", "")
+                buf = Text.RegularExpressions.Regex.Replace(buf, "/M$", "")
                 For i As Integer = 0 To 9
-                    buf = Replace(buf, "/" & i.ToString, "")
+                    buf = Text.RegularExpressions.Regex.Replace(buf, "/" & i.ToString & "$", "")
                 Next
                 '***************************************************************************************************************
                 If InStr(buf, "/") > 0 Then

@@ -183,6 +183,8 @@ Module ini
 
         QSL_str = GetIni("Config", "QSL_str", "", strPath & "digi2thw.ini")
 
+        set_mode = GetIni("Config", "set_mode", "", strPath & "digi2thw.ini")
+
         log_type = GetIni("Config", "log_type", "", strPath & "digi2thw.ini")
 
         rmks1_koumoku_jun = GetIni("Config", "rmks1_koumoku_jun", "", strPath & "digi2thw.ini")

@@ -35,15 +35,16 @@ Module send2ClubLog
                 ' before writing the body.
                 System.Net.ServicePointManager.Expect100Continue = False
                 Dim myHttpWebRequest As HttpWebRequest = WebRequest.Create("https://clublog.org/realtime.php")
-                Dim strPostData = "email=" & Clublog_mailaddress & "&"
-                strPostData &= "password=" & Clublog_password & "&"
-                strPostData &= "callsign=" & Clublog_callsign & "&"
-                strPostData &= "api=" & sAPI & "&"
+                ' Each value is URL-encoded, so "&", "+" or "%" in it reaches the server as it is.
+                Dim strPostData = "email=" & Uri.EscapeDataString(Clublog_mailaddress) & "&"
+                strPostData &= "password=" & Uri.EscapeDataString(Clublog_password) & "&"
+                strPostData &= "callsign=" & Uri.EscapeDataString(Clublog_callsign) & "&"
+                strPostData &= "api=" & Uri.EscapeDataString(sAPI) & "&"
                 ' The ADIF length must equal the character count, so a six-character callsign
                 ' gives "<STATION_CALLSIGN:6>".
                 tmp3 = "<STATION_CALLSIGN:" & Len(Clublog_callsign).ToString & ">" & Clublog_callsign & " "
                 PostDataADIF = "adif=" & last_qso_data_adif & tmp3
-                postData = strPostData & PostDataADIF & vbCrLf
+                postData = strPostData & "adif=" & Uri.EscapeDataString(last_qso_data_adif & tmp3) & vbCrLf
                 Dim byteArray As Byte() = System.Text.Encoding.ASCII.GetBytes(postData)
 
                 myHttpWebRequest.Method = "POST"
@@ -59,6 +60,7 @@ Module send2ClubLog
                 Dim myStreamReader As New StreamReader(myHttpWebResponse.GetResponseStream())
                 Dim strPage As String = myStreamReader.ReadToEnd
                 strResult = strPage.ToString
+                myHttpWebResponse.Close()
 
                 myHttpWebRequest = Nothing
                 myHttpWebResponse = Nothing

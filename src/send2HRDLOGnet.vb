@@ -18,7 +18,10 @@ Module send2HRDLOGnet
         s12 = "Callsign=" + HRDLOGnet_user + "&Code=" + HRDLOGnet_UploadCode + "&App=" + SoftVers + "&ADIFData=" + QSOADIF
         Dim cookieJar As New Net.CookieContainer
         Dim encoding As New Text.UTF8Encoding
-        Dim byteData() As Byte = encoding.GetBytes(s12)
+        ' The body carries each value URL-encoded, so "&", "+" or "%" in the record reaches the
+        ' server as it is. s12 itself is kept for the log files below.
+        Dim byteData() As Byte = encoding.GetBytes("Callsign=" + Uri.EscapeDataString(HRDLOGnet_user) + "&Code=" + Uri.EscapeDataString(HRDLOGnet_UploadCode) +
+                                                   "&App=" + Uri.EscapeDataString(SoftVers) + "&ADIFData=" + Uri.EscapeDataString(QSOADIF))
 
         Dim url As String
         url = "https://robot.hrdLog.net/NewEntry.aspx"
@@ -48,6 +51,7 @@ Module send2HRDLOGnet
 
         Dim resSt As System.IO.StreamReader = New System.IO.StreamReader(Res.GetResponseStream())
         resData = resSt.ReadToEnd()
+        Res.Close()
         Catch ex As Exception
             resData = ex.Message
         End Try
@@ -58,10 +62,10 @@ Module send2HRDLOGnet
         'results of replace commnad contains ".... <insert></insert> ....." if sucssessful
         'results of replace commnad contains ".... <insert></insert ....." if unsucssessful
         Dim s12_log As String = Replace(s12, "&Code=" + HRDLOGnet_UploadCode, "&Code=***")
-        ' Success needs both "<insert>" and "</insert". With no "<insert>" at all, the label is
-        ' not changed and nothing is logged.
+        ' Success needs both "<insert>" and the whole "</insert>". With no "<insert>" at all, the
+        ' label is not changed and nothing is logged.
         If InStr(buf, "<insert>") > 0 Then
-            If InStr(buf, "</insert") > 0 Then
+            If InStr(buf, "</insert>") > 0 Then
                 Form1.Label8.Text = "OK"
                 Form1.Label8.ForeColor = Color.Blue
                 Form1.Label8.Refresh()

@@ -56,6 +56,8 @@ Module send_to_LoTW
         qslmsg_adi = ""
         comment_adi = ""
         band_adi = ""
+        sent_adi = ""
+        rcvd_adi = ""
         Dim ymd_adi1, hhmm_adi1, hhmm_adi2, ymd_adi2, hhmm_adi3, hhmm_adi4 As String
 
         Dim delim0(0) As String
@@ -122,10 +124,11 @@ Module send_to_LoTW
             End If
         Next k
         CALL_a = "<call:" + Len(call_adi).ToString + ">" + call_adi + " "
-        ' On and off values change places here. The start uses the off date and the 6-digit off
-        ' time, and the end uses the original date and the 6-digit start time.
-        QSO_DATE_a = "<qso_date:8>" + ymd_adi2 + " "
-        TIME_ON_a = "<time_on:6>" + hhmm_adi4 + " <qso_date_off:8>" + ymd_adi1 + " <time_off:6>" + hhmm_adi2
+        ' On and off values change places here. The start uses the off date and the off time, and
+        ' the end uses the original date and the start time. A record without an off date or time
+        ' uses its start ones, and a 4-digit time gets "00" seconds.
+        QSO_DATE_a = "<qso_date:8>" + If(ymd_adi2, ymd_adi1) + " "
+        TIME_ON_a = "<time_on:6>" + Left(Trim(If(If(hhmm_adi4, hhmm_adi3), If(hhmm_adi2, hhmm_adi1))) + "00", 6) + "  <qso_date_off:8>" + ymd_adi1 + " <time_off:6>" + Left(Trim(If(hhmm_adi2, hhmm_adi1)) + "00", 6) + " "
         BAND_a = "<band:" + Len(band_adi).ToString + ">" + band_adi + " "
         FREQ_a = "<freq:" + Len(freq_adi).ToString + ">" + freq_adi + " "
         MODE_a = "<mode:" + Len(mode_adi).ToString + ">" + mode_adi + " "

@@ -6,8 +6,9 @@ Module send_to_QRZcom
             ' before the body.
             Net.ServicePointManager.Expect100Continue = False
             Dim request As Net.HttpWebRequest = Net.WebRequest.Create("https://logbook.qrz.com/api")
-            Dim param As String = "KEY=" & QRZcomLogbook_API_key & "&"
-            PostDataADIF = "ACTION=INSERT&ADIF=" + last_qso_data_adif
+            ' The key and the record are URL-encoded, so "&" or "+" in them reaches the server as it is.
+            Dim param As String = "KEY=" & Uri.EscapeDataString(QRZcomLogbook_API_key) & "&"
+            PostDataADIF = "ACTION=INSERT&ADIF=" + Uri.EscapeDataString(last_qso_data_adif)
             s2 = param + PostDataADIF + vbCrLf
             ' ASCII encoding turns any non-ASCII character in the record into "?".
             Dim bytes As Byte() = System.Text.Encoding.ASCII.GetBytes(s2)
@@ -22,13 +23,14 @@ Module send_to_QRZcom
             Dim response As Net.HttpWebResponse = request.GetResponse()
             Dim responseString As String = New IO.StreamReader(response.GetResponseStream()).ReadToEnd()
             resText1 = responseString.ToString
+            response.Close()
             request = Nothing        'this part added on Aug 25 2023
             response = Nothing
             responseString = Nothing
             s2 = ""
         Catch ex As Exception
-            ' An exception message is checked the same way as a server reply below.
-            resText1 = ex.Message
+            ' A failed request is reported as a failed reply below.
+            resText1 = "STATUS=FAIL " & ex.Message
         End Try
 
         ' The dialog and the error file appear only when the text contains "STATUS=". Each time,

@@ -137,12 +137,12 @@ Module logbooks
         Return Mid(adif, close + 1, length)
     End Function
 
-    ''' <summary>The fields of a form post; digi2thw sends the ADIF in it as it is.</summary>
+    ''' <summary>The fields of a form post, decoded as a form ("+" is a space, "%xx" a byte).</summary>
     Private Function FormFields(body As String) As Dictionary(Of String, String)
         Dim form As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         For Each pair As String In Trim(body).Split("&"c)
             Dim eq As Integer = InStr(pair, "=")
-            If eq > 0 Then form(Left(pair, eq - 1)) = Uri.UnescapeDataString(Mid(pair, eq + 1))
+            If eq > 0 Then form(Left(pair, eq - 1)) = Uri.UnescapeDataString(Mid(pair, eq + 1).Replace("+", " "))
         Next
         Return form
     End Function

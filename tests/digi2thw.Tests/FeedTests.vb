@@ -16,7 +16,7 @@ Public Class FeedTests
 
     <Fact>
     Public Sub each_QSO_JTDX_sends_over_TCP_gives_a_row_a_Hamlog_record_and_a_log_line()
-        Directory.CreateDirectory(env.FilePath("JTDX/org"))
+        Directory.CreateDirectory(env.FilePath("JTDX"))
         File.WriteAllText(env.FilePath("JTDX/JTDX.ini"), "[Configuration]" & vbLf & "EnableTCPConnection=true" & vbLf)
         File.WriteAllText(env.FilePath("jtdx_log.adi"), TestEnv.Adif("K1JTD", "20261201", "1015", "14.075500", "FT8") & vbLf)
         env.Ini("hamlog_hdb_dir=" & env.FilePath("Hamlog.hdb"), "jtdx_log_path=" & env.FilePath("jtdx_log.adi"),
@@ -37,6 +37,8 @@ Public Class FeedTests
                                                 TestEnv.Invoke(f, "Timer2_Tick", Nothing, EventArgs.Empty)
                                                 Return HdbCount() > n
                                             End Function))
+                ' JTDX's org folder is there from the second QSO on
+                Directory.CreateDirectory(env.FilePath("JTDX/org"))
             Next
         End Using
         Dim hdb = File.ReadAllLines(env.FilePath("Hamlog.hdb"))
@@ -45,7 +47,8 @@ Public Class FeedTests
         Assert.Equal(4, f.DataGridView1.Rows.Count)
         Assert.Equal("K9TCP", f.DataGridView1.Item(3, 2).Value)
         Assert.Equal(2, File.ReadAllLines(env.FilePath("wsjtx_log.adi")).Length)
-        Assert.Contains("<call:5>K8TCP", File.ReadAllText(env.FilePath("JTDX/org/wsjtx_log.adi")))
+        Assert.DoesNotContain("K8TCP", File.ReadAllText(env.FilePath("JTDX/org/wsjtx_log.adi")))
+        Assert.Contains("<call:5>K9TCP", File.ReadAllText(env.FilePath("JTDX/org/wsjtx_log.adi")))
     End Sub
 
     <Fact>

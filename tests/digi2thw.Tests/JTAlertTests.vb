@@ -18,11 +18,20 @@ Public Class JTAlertTests
         env.LogQso(f, TestEnv.Adif("K4NAM", "20261209", "0500", "14.074200", "FT8"))
         Assert.Equal("OK", OK_from_JTAlert)
         Assert.Equal("John", name_from_JTAlert)
-        Assert.Contains("|14.074|FT8 ||PM95 ||John||QTH:Atlanta GA||<end>|", env.ThwRecord())
+        Assert.Contains("|14.074|FT8 |291|PM95 ||John|United States|QTH:Atlanta GA||<end>|", env.ThwRecord())
 
         File.Delete(env.FilePath("thw_record.txt"))
         env.LogQso(f, TestEnv.Adif("K5OTH", "20261209", "0510", "14.074200", "FT8"))
         Assert.Equal("", OK_from_JTAlert)
-        Assert.Contains("|K5OTH|K5OTH|26/12/09|05:10U|-10 |-12 |14.074|FT8 ||PM95 ||||||<end>|", env.ThwRecord())
+        Assert.Contains("|K5OTH|K5OTH|26/12/09|05:10U|-10 |-12 |14.074|FT8 |291|PM95 |||United States|||<end>|", env.ThwRecord())
+    End Sub
+
+    <Fact>
+    Public Sub with_JTAlert_s_log_in_use_its_name_is_shown_with_the_QSO()
+        Directory.CreateDirectory(env.FilePath("HamApps/JA1XYZ/logs"))
+        File.WriteAllText(env.FilePath("HamApps/JA1XYZ/logs/lastqso.adi"), "<CALL:5>K4NAM <NAME:4>John <QTH:10>Atlanta GA <MODE:3>FT8 <EOR>" & vbLf)
+        Dim f = env.StartWithWsjtx("", "use_jtalert_log_flag=Yes", "QRZcom_ID=JA1XYZ")
+        env.LogQso(f, TestEnv.Adif("K4NAM", "20261209", "0500", "14.074200", "FT8"))
+        Assert.Contains("JOHN", f.Label10.Text)
     End Sub
 End Class

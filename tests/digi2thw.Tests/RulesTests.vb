@@ -32,6 +32,7 @@ Public Class RulesTests
     <Fact>
     Public Sub check_qrg_freq_gives_the_band_qrg_and_keeps_the_old_value_out_of_band()
         Dim env As New TestEnv
+        File.AppendAllText(env.FilePath("qrg_list.csv"), vbCrLf & vbCrLf)
         read_qrg_list_csv_sub()
         check_qrg_freq = "7.0745"
         check_qrg_freq_sub()
@@ -45,6 +46,7 @@ Public Class RulesTests
     <InlineData("DL1AB", "230", "Germany")>
     <InlineData("VK2ABC/P", "150", "Australia")>
     <InlineData("W1AW/KH6", "291", "United States")>
+    <InlineData("K1ABC/3H", "318", "China")>
     <InlineData("JA2ABC", "339", "Japan")>
     Public Sub THW_code_and_qth_from_the_shipped_cty_data(calls As String, code As String, name As String)
         Dim env As New TestEnv

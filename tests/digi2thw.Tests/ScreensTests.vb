@@ -66,7 +66,8 @@ Public Class ScreensTests
     <Fact>
     Public Sub after_Disp_the_next_search_shows_the_band_table_again()
         Dim f = env.StartWithWsjtx("", "callsign_band_mode_disp=Yes", "qso_rireki_disp=No")
-        File.AppendAllText(env.FilePath("digi2thw_log_tmp.csv"), "2026-12-02,11:21,DL1A,JO62,7.041500,FT4,-05,-07,W" & vbLf)
+        ' 60 m has no row in the table
+        File.AppendAllText(env.FilePath("digi2thw_log_tmp.csv"), "2026-12-02,11:21,DL1A,JO62,7.041500,FT4,-05,-07,W" & vbLf & "2026-12-02,11:30,DL1A,JO62,5.357000,FT8,-05,-07,W" & vbLf)
         f.TextBox1.Text = "K1ABC"
         f.Button2.PerformClick()
         Dim f9 = Application.OpenForms.OfType(Of Form9).Single()

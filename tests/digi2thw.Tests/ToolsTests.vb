@@ -39,17 +39,22 @@ Public Class ToolsTests
         Assert.Contains("<call:6>K3UPL  <qso_date:8>20261212  <time_on:6>022030  <qso_date_off:8>20261212  <time_off:6>022000", sent)
         Assert.Contains(sent, File.ReadAllText(env.FilePath("tqsl_record.txt")))
         Assert.Contains("1 QSO record(s)", File.ReadAllText(env.FilePath("send2LoTW_results.txt")))
+
+        ' 4-digit times and no off date
+        last_qso_data_adif = "<call:5>K3FOU <qso_date:8>20261212 <time_on:4>0230 <time_off:4>0231 <band:3>20m <mode:3>FT8 <eor>"
+        f.Send2LOTWToolStripMenuItem.PerformClick()
+        Assert.Contains("<qso_date:8>20261212  <time_on:6>023100  <qso_date_off:8>20261212  <time_off:6>023000", File.ReadAllText(env.FilePath("send2LoTW.adi")))
     End Sub
 
     <Fact>
     Public Sub Form4_asks_for_the_present_time_plus_the_step()
         Using f As New Form4
             f.Show()
-            f.NumericUpDown1.Value = 2
-            Dim expected = Date.Now.AddSeconds(2)
+            f.NumericUpDown1.Value = 0.3D
+            Dim expected = Date.Now.AddSeconds(0.3)
             f.Button1.PerformClick()
             Dim asked = Date.ParseExact(File.ReadAllText(env.FilePath("settime.txt")).Trim(), "yyyy/MM/dd HH:mm:ss.fff", Globalization.CultureInfo.InvariantCulture)
-            Assert.InRange((asked - expected).TotalSeconds, -1.5, 1.5)
+            Assert.InRange((asked - expected).TotalSeconds, -0.2, 0.2)
         End Using
     End Sub
 End Class

@@ -13,6 +13,11 @@ Public Class UploadsTests
         TestEnv.CloseForm1()
     End Sub
 
+    ''' <summary>A comment with the characters that a form post gives a meaning of their own.</summary>
+    Private Shared Function WithAmpersandAndPlus(qso As String) As String
+        Return qso.Replace("<comment:3>TNX", "<comment:5>A&B+C")
+    End Function
+
     Private Shared Function Kept(service As String, call_ As String) As String()
         Return File.ReadAllLines(Environment.GetEnvironmentVariable("DIGI2THW_LOGBOOKS_RECORD")).Where(
             Function(line) line.StartsWith(service & vbTab) AndAlso line.Contains("<call:" & call_.Length & ">" & call_)).ToArray()
@@ -21,12 +26,13 @@ Public Class UploadsTests
     <Fact>
     Public Sub ClubLog_keeps_a_new_QSO_answers_Dupe_to_it_again_and_refuses_an_upload_without_callsign()
         Dim f = env.StartWithWsjtx("", "auto_sent_to_ClubLog=Yes", "ClubLog_callsign=JA1XYZ", "ClubLog_password=pw", "ClubLog_mailaddress=ja1xyz@example.org")
-        Dim qso = TestEnv.Adif("K3CLB", "20261212", "0220", "14.074500", "FT8")
+        Dim qso = WithAmpersandAndPlus(TestEnv.Adif("K3CLB", "20261212", "0220", "14.074500", "FT8"))
         env.LogQso(f, qso)
         Assert.Equal(Drawing.Color.Blue, f.Label8.ForeColor)
         Assert.Contains("adif=" & qso & "<STATION_CALLSIGN:6>JA1XYZ", File.ReadAllText(env.FilePath("send_to_ClubLog.adi")))
         Assert.Single(Kept("ClubLog", "K3CLB"))
         Assert.Contains("<mode:3>FT8 <rst_sent:3>-10 <rst_rcvd:3>-12 <qso_date:8>20261212 <time_on:6>022000", Kept("ClubLog", "K3CLB")(0))
+        Assert.Contains("<comment:5>A&B+C <eor>", Kept("ClubLog", "K3CLB")(0))
 
         env.LogQso(f, qso)
         Assert.Equal("Dupe", f.Label9.Text)
@@ -41,10 +47,10 @@ Public Class UploadsTests
     <Fact>
     Public Sub HRDLOG_keeps_a_QSO_with_the_upload_code_and_takes_the_NG_path_without_it()
         Dim f = env.StartWithWsjtx("", "auto_sent_to_HRDLOGnet=Yes", "HRDLOGnet_user=JA1XYZ", "HRDLOGnet_UploadCode=code1")
-        env.LogQso(f, TestEnv.Adif("K3HRD", "20261212", "0240", "7.074000", "FT8"))
+        env.LogQso(f, WithAmpersandAndPlus(TestEnv.Adif("K3HRD", "20261212", "0240", "7.074000", "FT8")))
         Assert.Equal("OK", f.Label8.Text)
         Assert.Contains("Callsign=JA1XYZ&Code=***&", File.ReadAllText(env.FilePath("send_to_HRDLOGne.adi")))
-        Assert.Contains("<freq:8>7.074000", Kept("HRDLOG", "K3HRD").Single())
+        Assert.Contains("<freq:8>7.074000 <tx_pwr:2>50 <comment:5>A&B+C <eor>", Kept("HRDLOG", "K3HRD").Single())
 
         HRDLOGnet_UploadCode = ""
         last_qso_data_adif = TestEnv.Adif("K3HRE", "20261212", "0250", "7.074000", "FT8")
@@ -57,9 +63,9 @@ Public Class UploadsTests
     <Fact>
     Public Sub QRZ_keeps_a_new_QSO_and_reports_the_same_QSO_again_as_failed()
         Dim f = env.StartWithWsjtx("", "auto_sent_to_QRZcomLogbook=Yes", "QRZcomLogbook_API_key=ABCD-1234")
-        Dim qso = TestEnv.Adif("K3QRZ", "20261212", "0300", "21.074000", "FT4")
+        Dim qso = WithAmpersandAndPlus(TestEnv.Adif("K3QRZ", "20261212", "0300", "21.074000", "FT4"))
         env.LogQso(f, qso)
-        Assert.Single(Kept("QRZ", "K3QRZ"))
+        Assert.Contains("<comment:5>A&B+C <eor>", Kept("QRZ", "K3QRZ").Single())
         Assert.False(File.Exists(env.FilePath("QRZcomLogbook_error.txt")))
 
         ' The failure is shown in a message box, which the user closes
