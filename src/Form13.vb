@@ -177,6 +177,8 @@ Public Class Form13
     End Sub
     Private Sub Button2_2()
         ini_read()
+        ' Without an MSHV log there is nothing to show.
+        If Not File.Exists(mshv_log_path) Then Exit Sub
         Dim fileLines As String()
         Dim lines As Integer
         fileLines = File.ReadAllLines(mshv_log_path, Encoding.Default)
