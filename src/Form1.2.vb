@@ -264,7 +264,8 @@ Partial Public Class Form1
                         lines = IO.File.ReadAllLines(mshv_log_path, Encoding.Default)
                         lineCount = lines.Count
                         mshv_flag = 1
-                        mshv_rec = lineCount - 4
+                        ' A log of fewer than four lines holds no record yet.
+                        mshv_rec = Math.Max(lineCount - 4, 0)
                         Timer8.Enabled = False
                         If js8call_mshv_disp_flag = "Yes" Then
                             Label17.Text = Microsoft.VisualBasic.Right("     " & mshv_rec.ToString, 6) & " 件"

@@ -223,17 +223,17 @@ Partial Public Class Form1
                     If js8call_mshv_disp_flag = "Yes" Then
                         Label16.Text = buf1
                     End If
-                    If IO.File.Exists(mshv_log_path) AndAlso IO.File.ReadAllLines(mshv_log_path).Length >= 4 Then
+                    If IO.File.Exists(mshv_log_path) Then
                         Dim allLines As String() = IO.File.ReadAllLines(mshv_log_path, System.Text.Encoding.Default)
                         Dim i_n = allLines.Count()
                         mshv_flag = 1
                         ' The last record is taken to be the fourth line from the end. For
                         ' example, 11 lines give index 7 and mshv_rec = 7. A file with fewer than
-                        ' four lines is left until it has them.
-                        ft8_str_last = allLines(i_n - 4)
+                        ' four lines holds no record yet.
+                        If i_n >= 4 Then ft8_str_last = allLines(i_n - 4)
                         last_qso_data_adif = ft8_str_last
                         ft8_str_last_mshv = ft8_str_last
-                        mshv_rec = i_n - 4
+                        mshv_rec = Math.Max(i_n - 4, 0)
 
                         If MSHV_QSOs_old < mshv_rec Then
                             ' Timer8 is stopped while the new records are forwarded and started
