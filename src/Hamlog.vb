@@ -55,7 +55,7 @@ Module Hamlog
     ''' <summary>
     ''' THW が受け取る Shift-JIS でのバイト数
     ''' </summary>
-    Public Function LenB(<MarshalAs(UnmanagedType.LPStr)> ByVal str As String) As Integer
+    Public Function LenB(ByVal str As String) As Integer
         Return Encoding.GetEncoding(932).GetByteCount(str)
     End Function
 

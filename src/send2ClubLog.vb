@@ -19,7 +19,7 @@ Module send2ClubLog
     ''' </summary>
     Public Sub send_to_ClubLog_sub()
 
-        Dim strResult, tmp_str As String
+        Dim strResult As String
 
         ' 自局のデータ
         Dim StationCallsign As String
